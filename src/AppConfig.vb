@@ -29,6 +29,8 @@ Public Class AppConfig
     Public SpeakPhrase As String
     Public DQPhrase As String
     Public FlyingPhrase As String
+    Public DefPhrase As String
+    Public DefTime As String
     Public EffectFontName As String
     Public EffectFontSize As Single = 12
     Public EffectFontStyle As FontStyle = FontStyle.Bold

@@ -8,12 +8,6 @@ Imports System.Drawing.Text
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    <DllImport("user32.dll", EntryPoint:="ReleaseCapture")>
-    Private Shared Function ReleaseCapture() As Boolean
-    End Function
-    <DllImport("user32.dll", EntryPoint:="SendMessage")>
-    Private Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
-    End Function
     Private Sub pnlTitleBar_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles pnlTitleBar.MouseDown
         If e.Button = MouseButtons.Left Then
             ' The panel holds mouse capture after the press; it must be released first or the

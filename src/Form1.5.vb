@@ -9,9 +9,6 @@ Partial Public Class Form1
     ' 現在の設定を保持するフィールド
 
     ' --- オリジナル変数定義 ---
-    <DllImport("user32.dll", EntryPoint:="WindowFromPoint")>
-    Private Shared Function WindowFromPoint(p As System.Drawing.Point) As IntPtr
-    End Function
 
 #Region "ボタンショートカット表示更新処理"
     Public Sub UpdateButtonShortcutText()

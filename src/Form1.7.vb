@@ -224,6 +224,17 @@ Partial Public Class Form1
 
     End Sub
 
+    Private Sub PlayChime(useCustomChime As Boolean, customChimePath As String)
+        Try
+            If useCustomChime AndAlso IO.File.Exists(customChimePath) Then
+                My.Computer.Audio.Play(customChimePath, AudioPlayMode.WaitToComplete)
+                Return
+            End If
+        Catch
+        End Try
+        My.Computer.Audio.Play(My.Resources.Resource1.maou_se_chime11, AudioPlayMode.WaitToComplete)
+    End Sub
+
 #End Region
 
 End Class

@@ -12,7 +12,7 @@ Partial Public Class Form1
     ''' Start masterSW first. Both start ticks are read from it, and 0 in a start tick means no car
     ''' has started.
     ''' </summary>
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs)
+    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         masterSW.Start()
         Me.ShowInTaskbar = True
         Me.Icon = My.Resources.Resource1.iconicon
@@ -127,7 +127,7 @@ Partial Public Class Form1
     ''' Start-light sequence. Ticks 1–3 light red lamps 0, 1 and 2 one second apart, each with a
     ''' beep. Tick 4 holds for a random time, and tick 5 gives the go signal and starts timing.
     ''' </summary>
-    Private Sub tmrSignal_Tick(sender As System.Object, e As System.EventArgs)
+    Private Sub tmrSignal_Tick(sender As System.Object, e As System.EventArgs) Handles tmrSignal.Tick
         signalStep += 1
         ' Reset on every tick so the random hold from tick 4 applies once only.
         tmrSignal.Interval = 1000

@@ -208,6 +208,12 @@ Partial Public Class Form1
     Private Shared Function ImmReleaseContext(ByVal hwnd As IntPtr, ByVal himc As IntPtr) As Integer
     End Function
 
+    Private Sub ForceImeOff()
+        Dim himc As IntPtr = ImmGetContext(Me.Handle)
+        ImmSetOpenStatus(himc, 0)
+        ImmReleaseContext(Me.Handle, himc)
+    End Sub
+
     ''' <summary>
     ''' Drawing.Point has the same two-Int32 layout as the Win32 POINT, so it can be passed by
     ''' value. It is in screen coordinates.
