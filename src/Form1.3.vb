@@ -598,7 +598,7 @@ Partial Public Class Form1
         AppendRecord(currentZekken, finalDisplayString)
 
         ' TimerTickが上書きするのを防ぐため、ここでも結果を保持させる
-        lastResultRecord = New RaceRecord With {.FinalTimeStr = finalDisplayString, .IsDQ = isDQ}
+        lastResultRecord = New RaceRecord With {.FinalTimeStr = finalDisplayString, .IsDQ = isDQ, .P1Count = p1Count, .P2Count = p2Count}
 
         ' 音声の組み立て（ベスト時はベスト用を優先）
         Dim phrase As String = ""

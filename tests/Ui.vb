@@ -3,24 +3,32 @@ Imports System.Reflection
 Imports GymkhanaLapTimer.My
 
 ''' <summary>
-''' Starts the program's main form as the program does, from its own folder with no appconfig.xml,
-''' and drives it as a user would: buttons, keys, and the modal boxes that the code opens.
+''' Starts the program's main form as the program does, from its own folder, and drives it as a
+''' user would: buttons, keys, and the modal boxes that the code opens.
 ''' </summary>
 Public Class Ui
     Implements IDisposable
 
     Public ReadOnly Main As Form1
 
-    Public Sub New(Optional prepare As Action = Nothing)
+    ''' <summary>
+    ''' With no settings the start is a first run. Settings given are saved as appconfig.xml
+    ''' first, on top of no chatter guard, a 1 s result hold and no speech, to keep runs short.
+    ''' </summary>
+    Public Sub New(Optional settings As Action(Of AppConfig) = Nothing)
         Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
         File.Delete("appconfig.xml")
-        prepare?.Invoke()
+        If settings IsNot Nothing Then
+            Dim cfg As New AppConfig With {.ChataTimeSec = 0, .DisplayTimeSec = 1, .SpeakMode = 0}
+            settings(cfg)
+            cfg.Save()
+        End If
         Main = MyProject.Forms.Form1
         Main.Show()
         Pump(200)
     End Sub
 
-    ''' <summary>Lets the form's timers and events run for the given time.</summary>
+    ''' <summary>Lets the program's timers and events run for the given time.</summary>
     Public Shared Sub Pump(ms As Integer)
         Dim sw = Stopwatch.StartNew()
         Do
@@ -41,15 +49,30 @@ Public Class Ui
 
     ''' <summary>A key pressed while the main window has the focus.</summary>
     Public Sub Press(key As Keys)
-        Dim m = Message.Create(Main.Handle, &H100, New IntPtr(key), IntPtr.Zero)
-        Dim process = GetType(Form).GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic)
-        If Not CBool(process.Invoke(Main, New Object() {m, key})) Then Main.GetType().GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {New KeyEventArgs(key)})
+        SendKey(Main, key)
+    End Sub
+
+    ''' <summary>A key pressed in a control: the form's command keys first, then KeyDown.</summary>
+    Public Shared Sub SendKey(target As Control, key As Keys)
+        Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Dim m = Message.Create(target.Handle, &H100, New IntPtr(key), IntPtr.Zero)
+        Dim form = target.FindForm()
+        If Not CBool(GetType(Form).GetMethod("ProcessCmdKey", flags).Invoke(form, New Object() {m, key})) Then
+            Dim e As New KeyEventArgs(key)
+            If form.KeyPreview AndAlso form IsNot target Then GetType(Control).GetMethod("OnKeyDown", flags).Invoke(form, {e})
+            If Not e.Handled Then GetType(Control).GetMethod("OnKeyDown", flags).Invoke(target, {e})
+        End If
+        Application.DoEvents()
+    End Sub
+
+    Public Shared Sub ClickOn(c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
         Application.DoEvents()
     End Sub
 
     ''' <summary>
     ''' Runs an action that opens modal windows; each one is handed to answer when it shows.
-    ''' Returns the texts the modal windows showed.
+    ''' Returns the texts that the modal windows showed.
     ''' </summary>
     Public Shared Function WithModals(action As Action, answer As Action(Of Form)) As List(Of String)
         Dim seen As New List(Of String)
@@ -75,17 +98,28 @@ Public Class Ui
     End Function
 
     ''' <summary>Clicks the modal window's button whose text starts with one of the words.</summary>
-    Public Shared Sub Click(f As Form, ParamArray words As String())
+    Public Shared Sub Answer(f As Form, ParamArray words As String())
         Dim b = Controls(f).OfType(Of Button)().FirstOrDefault(Function(x) words.Any(Function(w) x.Text.Replace("&", "").StartsWith(w, StringComparison.OrdinalIgnoreCase)))
         If b IsNot Nothing Then b.PerformClick() Else f.Close()
     End Sub
+
+    Public Shared Function Open(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+    End Function
+
+    ''' <summary>A private field of one of the program's objects, for what a window only draws.</summary>
+    Public Shared Function Field(o As Object, name As String) As Object
+        Return o.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(o)
+    End Function
 
     Public Shared Function Controls(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Controls(x)))
     End Function
 
+    ''' <summary>A window's texts; Mono's message box draws its message from a field.</summary>
     Public Shared Function AllText(f As Form) As String
-        Return f.Text & " " & String.Join(" ", Controls(f).Select(Function(c) c.Text))
+        Dim message = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(f)
+        Return f.Text & " " & CStr(message) & " " & String.Join(" ", Controls(f).Select(Function(c) c.Text))
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -93,6 +127,10 @@ Public Class Ui
             If f IsNot Main Then f.Close()
         Next
         Main.Close()
+        ' The form's own timers outlive it; the program ends with it, a test goes on.
+        For Each f In GetType(Form1).GetFields(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+            If f.FieldType Is GetType(Timer) Then DirectCast(f.GetValue(Main), Timer)?.Stop()
+        Next
         Main.Dispose()
         Pump(50)
     End Sub
