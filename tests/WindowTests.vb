@@ -1,0 +1,42 @@
+Imports System.Reflection
+
+Public Class WindowTests
+
+    <Fact>
+    Public Sub AnnouncementPanelSlidesOutKeepsPhrasesAndWritingModeTypes()
+        Using ui As New Ui()
+            ui.Main.btnExpand.PerformClick()
+            Assert.True(Ui.WaitFor(Function() ui.Main.Width = 1200, 3000))
+            Assert.True(ui.Main.txtPhrase10.Visible)
+            ui.Main.txtPhrase3.Text = "Next rider please"
+            GetType(Control).GetMethod("OnLeave", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ui.Main.txtPhrase3, {EventArgs.Empty})
+            Assert.Equal("Next rider please", GymkhanaLapTimer.My.MySettings.Default.Phrase3)
+            ui.Main.chkKaki.Checked = True
+            Assert.True(ui.Main.lblInputStatus.Visible)
+            ui.Press(Keys.Space)
+            Ui.Pump(100)
+            Assert.Equal("0.000", ui.Main.lblMainDisplay.Text)
+            ui.Main.chkKaki.Checked = False
+            Assert.False(ui.Main.lblInputStatus.Visible)
+            ui.Main.btnExpand.PerformClick()
+            Assert.True(Ui.WaitFor(Function() ui.Main.Width = 885, 3000))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CloseSavesTheSettingsAndFocusLossWarns()
+        Using ui As New Ui()
+            Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
+            GetType(Form).GetMethod("OnDeactivate", flags).Invoke(ui.Main, {EventArgs.Empty})
+            Dim alert = DirectCast(Ui.Field(ui.Main, "pnlFocusAlert"), Panel)
+            Assert.True(alert.Visible)
+            Assert.Contains("Keyboard Inactive", alert.Controls(0).Text)
+            GetType(Form).GetMethod("OnActivated", flags).Invoke(ui.Main, {EventArgs.Empty})
+            Assert.False(alert.Visible)
+            ui.Main.currentConfig.SpeakPhrase = "Closing time"
+            ui.Main.btnClose.PerformClick()
+            Assert.True(ui.Main.IsDisposed OrElse Not ui.Main.Visible)
+            Assert.Equal("Closing time", AppConfig.Load().SpeakPhrase)
+        End Using
+    End Sub
+End Class
