@@ -792,9 +792,9 @@ Public Class Form4
             ' コントロール名を文字列で指定してインスタンスから取得
             ' コンパイル時のエラーを回避しながら、実行時にコントロールを取得します。
             Dim mainPic As PictureBox = Nothing
-            ' Form3's picBackground field is looked up by name, including non-public fields. If it
-            ' is renamed, GetField returns Nothing and the sync silently does nothing.
-            Dim fieldInfo As System.Reflection.FieldInfo = GetType(Form3).GetField("picBackground", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic)
+            ' Form3's picBackground is WithEvents, so it is a property, looked up by name including
+            ' non-public ones. If it is renamed, GetProperty returns Nothing and the sync does nothing.
+            Dim fieldInfo As System.Reflection.PropertyInfo = GetType(Form3).GetProperty("picBackground", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic)
 
             If fieldInfo IsNot Nothing Then
                 mainPic = CType(fieldInfo.GetValue(f3), PictureBox)

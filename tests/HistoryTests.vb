@@ -85,7 +85,7 @@ Public Class HistoryTests
             File.Delete(path)
             said = Ui.WithModals(Sub() ui.Main.btnSaveCSV.PerformClick(),
                                  Sub(f)
-                                     Dim name = Ui.Controls(f).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.Text.EndsWith(".csv"))
+                                     Dim name = Ui.Controls(f).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList)
                                      If name IsNot Nothing Then
                                          name.Text = path
                                          Ui.Answer(f, "Save")

@@ -109,7 +109,8 @@ Public Class Ui
 
     ''' <summary>A private field of one of the program's objects, for what a window only draws.</summary>
     Public Shared Function Field(o As Object, name As String) As Object
-        Return o.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(o)
+        Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Return If(CObj(o.GetType().GetField(name, flags)?.GetValue(o)), o.GetType().GetProperty(name, flags).GetValue(o))
     End Function
 
     Public Shared Function Controls(c As Control) As IEnumerable(Of Control)
