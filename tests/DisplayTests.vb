@@ -1,0 +1,115 @@
+Imports System.Reflection
+Imports System.Runtime.InteropServices
+
+Public Class DisplayTests
+
+    Private Shared Function OpenDisplay(ui As Ui) As Form2
+        ui.Main.btnForm2.PerformClick()
+        Return Ui.Open(Of Form2)()
+    End Function
+
+    <Fact>
+    Public Sub DisplayShowsTheLiveTimeIconsBestFlashAndMissedCourse()
+        Using ui As New Ui(Sub(c) Return)
+            Dim display = OpenDisplay(ui)
+            ui.Press(Keys.Space)
+            Assert.True(Ui.WaitFor(Function() CStr(Ui.Field(display, "_timeText")) <> "0.000"))
+            ui.Press(Keys.W)
+            Assert.Equal(1, Ui.Field(display, "_p2Count"))
+            ui.Press(Keys.Z)
+            Assert.True(CBool(Ui.Field(display, "_isEffectActive")))
+            Assert.Equal("New Best Record!", Ui.Field(display, "_effectText"))
+            Assert.Equal(ui.Main.lblMainDisplay.Text, Ui.Field(display, "_timeText"))
+            Assert.True(Ui.WaitFor(Function() ui.Main.lblMainDisplay.Text = "0.000", 3000))
+            ui.Press(Keys.Space)
+            ui.Press(Keys.M)
+            Assert.True(CBool(Ui.Field(display, "_isDQMode")))
+            Assert.Equal("Missed Course", Ui.Field(display, "_effectText"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DisplayShowsMeasuringWhenTheTimeShowsOnlyOnStop()
+        Using ui As New Ui(Sub(c) c.ShowOnStopOnly = True)
+            Dim display = OpenDisplay(ui)
+            ui.Press(Keys.Space)
+            Assert.True(CBool(Ui.Field(display, "_isMeasuringMode")))
+            Assert.True(CBool(Ui.Field(display, "_showOnStopOnly")))
+            ui.Press(Keys.Z)
+            Assert.False(CBool(Ui.Field(display, "_isMeasuringMode")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DisplayMenuClosesItAndItsMenuMaximises()
+        Using ui As New Ui()
+            Dim display = OpenDisplay(ui)
+            Dim items = display.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)().ToArray()
+            Assert.Equal({"Maximize / Restore", "Close"}, items.Select(Function(i) i.Text))
+            items(1).PerformClick()
+            Assert.True(display.IsDisposed)
+            ' A new one opens from the main window after the old one closed.
+            Assert.NotNull(OpenDisplay(ui))
+        End Using
+    End Sub
+
+    Private Shared Function HitTest(f As Form, x As Integer, y As Integer) As Integer
+        Dim p = f.PointToScreen(New Point(x, y))
+        Dim m = Message.Create(f.Handle, &H84, IntPtr.Zero, New IntPtr((p.Y << 16) Or (p.X And &HFFFF)))
+        Dim args As Object() = {m}
+        f.GetType().GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, args)
+        Return DirectCast(args(0), Message).Result.ToInt32()
+    End Function
+
+    <Fact>
+    Public Sub BorderlessWindowsResizeFromTheirEdgesAndTheDisplayDragsAndKeepsItsShape()
+        Using ui As New Ui()
+            Dim display = OpenDisplay(ui)
+            Dim w = display.ClientSize.Width, h = display.ClientSize.Height
+            Assert.Equal(13, HitTest(display, 2, 2))
+            Assert.Equal(11, HitTest(display, w - 2, h \ 2))
+            Assert.Equal(15, HitTest(display, w \ 2, h - 2))
+            Assert.Equal(2, HitTest(display, w \ 2, h \ 2))
+            ' Resizing by the edge keeps the 16:9 shape: the height follows the width.
+            Dim rc = Marshal.AllocHGlobal(16)
+            Try
+                Marshal.StructureToPtr(New Form2.RECT With {.Left = 0, .Top = 0, .Right = 1600, .Bottom = 500}, rc, False)
+                Dim args As Object() = {Message.Create(display.Handle, 532, IntPtr.Zero, rc)}
+                display.GetType().GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(display, args)
+                Assert.Equal(900, Marshal.PtrToStructure(Of Form2.RECT)(rc).Bottom)
+            Finally
+                Marshal.FreeHGlobal(rc)
+            End Try
+            ui.Main.btnForm3.PerformClick()
+            Dim signal = Ui.Open(Of Form3)()
+            Assert.Equal(17, HitTest(signal, signal.ClientSize.Width - 2, signal.ClientSize.Height - 2))
+            Assert.Equal(10, HitTest(signal, 2, signal.ClientSize.Height \ 2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SignalWindowShowsTheCourseImageInvertedAndClosesFromItsMenu()
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "course-signal.png")
+        Using bmp As New Bitmap(4, 4)
+            Using g = Graphics.FromImage(bmp)
+                g.Clear(Color.FromArgb(255, 51, 0, 255))
+            End Using
+            bmp.Save(path, Imaging.ImageFormat.Png)
+        End Using
+        Using ui As New Ui(Sub(c)
+                               c.CourseImagePath = path
+                               c.InvertCourseImage = True
+                           End Sub)
+            ui.Main.btnForm3.PerformClick()
+            Dim signal = Ui.Open(Of Form3)()
+            Dim background = DirectCast(Ui.Field(signal, "picBackground"), PictureBox)
+            Assert.Equal(Color.FromArgb(255, 204, 255, 0), DirectCast(background.Image, Bitmap).GetPixel(1, 1))
+            Dim items = signal.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)().ToArray()
+            Assert.Equal({"Maximize", "Close"}, items.Select(Function(i) i.Text))
+            items(1).PerformClick()
+            Assert.True(signal.IsDisposed)
+            ' With the signal window gone, SIGNAL asks for it again.
+            Assert.Single(Ui.WithModals(Sub() ui.Press(Keys.Enter), Sub(f) Ui.Answer(f, "OK")))
+        End Using
+    End Sub
+End Class
