@@ -60,6 +60,18 @@ Public Class MainWindowTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub StartWithinTheChatterTimeIsIgnored()
+        Using ui As New Ui(Sub(c) c.ChataTimeSec = 10)
+            ui.Press(Keys.Space)
+            ui.Main.txtZekken.Text = "2"
+            ui.Press(Keys.Space)
+            Ui.Pump(100)
+            Assert.Equal("WAIT...", ui.Main.btnStart.Text)
+            Assert.Equal("No.-- ON COURSE : 0:00.000", ui.Main.lblNextIndicator.Text)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData(2)>
     <InlineData(3)>
@@ -121,9 +133,11 @@ Public Class MainWindowTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub SignalCountsDownAndGreenStartsTheClockInMode1()
-        Using ui As New Ui(Sub(c) c.MeasureModeIndex = 1)
+    <Theory>
+    <InlineData(1, True)>
+    <InlineData(0, False)>
+    Public Sub SignalCountsDownAndGreenStartsTheClockOnlyInSignalModes(mode As Integer, starts As Boolean)
+        Using ui As New Ui(Sub(c) c.MeasureModeIndex = mode)
             ui.Main.btnForm3.PerformClick()
             Dim signal = Ui.Open(Of Form3)()
             Assert.NotNull(signal)
@@ -134,7 +148,7 @@ Public Class MainWindowTests
             Assert.Equal("0.000", ui.Main.lblMainDisplay.Text)
             Dim green = DirectCast(Ui.Field(signal, "pnlBlue"), Panel)
             Assert.True(Ui.WaitFor(Function() green.Visible, 4000))
-            Assert.True(Ui.WaitFor(Function() ui.Main.lblMainDisplay.Text <> "0.000"))
+            Assert.Equal(starts, Ui.WaitFor(Function() ui.Main.lblMainDisplay.Text <> "0.000", 1000))
         End Using
     End Sub
 
@@ -192,6 +206,11 @@ Public Class MainWindowTests
             ' Sooner than the best split: a negative gap on a red band.
             Assert.StartsWith("-", CStr(Ui.Field(display, "_splitDiffText")))
             Assert.Equal(Color.Red, Ui.Field(display, "_splitBackColor"))
+            ' A slower run keeps the best run's split.
+            Dim bestSplit = ui.Main.lblBestSplit.Text
+            ui.Press(Keys.W)
+            ui.Press(Keys.Z)
+            Assert.Equal(bestSplit, ui.Main.lblBestSplit.Text)
         End Using
     End Sub
 

@@ -89,6 +89,7 @@ Public Class SpeechTests
                 ui.Press(Keys.W)
             Next
             ui.Press(Keys.Z)
+            Assert.Matches("Time: 1:00\.[0-9]{3} ", ui.Main.lstHistory.Items(0).ToString())
             Assert.StartsWith("New Best Record!、, 1 minute, 0 point ", server.Heard(1).Single())
         End Using
     End Sub
@@ -108,6 +109,16 @@ Public Class SpeechTests
             Assert.True(Ui.WaitFor(Function() reds(0).BackColor = Color.Red, 5000))
             ui.Press(Keys.Space)
             Assert.Equal("False Start", server.Heard(3)(2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SpeechOffSaysNothing()
+        Using server As New Listener(), ui As New Ui(Sub(c) c.SpeakMode = 0)
+            ui.Press(Keys.Space)
+            ui.Press(Keys.M)
+            ui.Press(Keys.Z)
+            Assert.Empty(server.Heard(1, 3000))
         End Using
     End Sub
 
