@@ -1,6 +1,7 @@
-' Stand-in for My.Computer.Audio.Play(Byte(), AudioPlayMode) from Mono's Visual Basic library, which
-' reads a stream that it has already closed and so kills the process. It plays through
-' System.Media.SoundPlayer and keeps the stream open while it plays; the other members are Mono's.
+' Stand-in for My.Computer.Audio.Play from Mono's Visual Basic library. Play(Byte(), Background)
+' there reads a stream that it has already closed and kills the process, and the WaitToComplete
+' plays (SoundPlayer.PlaySync) never return on a machine without a sound device. This plays through
+' System.Media.SoundPlayer, keeps the stream open while it plays, and waits out a WAV's length.
 Imports System.IO
 Imports System.Media
 
@@ -14,18 +15,39 @@ Namespace My
 
         Private player As SoundPlayer
 
+        Public Overloads Sub Play(location As String, playMode As AudioPlayMode)
+            Play(File.ReadAllBytes(location), playMode)
+        End Sub
+
+        Public Overloads Sub Play(stream As Stream, playMode As AudioPlayMode)
+            Using copy As New MemoryStream()
+                stream.CopyTo(copy)
+                Play(copy.ToArray(), playMode)
+            End Using
+        End Sub
+
         Public Overloads Sub Play(data As Byte(), playMode As AudioPlayMode)
             ' A new sound cuts off the one still playing, as in the framework.
             player?.Stop()
             player = New SoundPlayer(New MemoryStream(data))
-            Select Case playMode
-                Case AudioPlayMode.WaitToComplete
-                    player.PlaySync()
-                Case AudioPlayMode.BackgroundLoop
-                    player.PlayLooping()
-                Case Else
-                    player.Play()
-            End Select
+            If playMode = AudioPlayMode.BackgroundLoop Then
+                player.PlayLooping()
+            Else
+                player.Play()
+                If playMode = AudioPlayMode.WaitToComplete Then Threading.Thread.Sleep(WavLength(data))
+            End If
         End Sub
+
+        ''' <summary>Milliseconds of sound in a RIFF WAV: the data chunk's size over the byte rate.</summary>
+        Private Shared Function WavLength(data As Byte()) As Integer
+            Dim byteRate = BitConverter.ToInt32(data, 28)
+            Dim at = 12
+            Do While at + 8 <= data.Length
+                Dim size = BitConverter.ToInt32(data, at + 4)
+                If Text.Encoding.ASCII.GetString(data, at, 4) = "data" Then Return CInt(CLng(size) * 1000 \ Math.Max(1, byteRate))
+                at += 8 + size + (size And 1)
+            Loop
+            Return 0
+        End Function
     End Class
 End Namespace
