@@ -80,8 +80,7 @@ Public Class DisplayTests
             Finally
                 Marshal.FreeHGlobal(rc)
             End Try
-            ui.Main.btnForm3.PerformClick()
-            Dim signal = Ui.Open(Of Form3)()
+            Dim signal = ui.OpenSignal()
             Assert.Equal(17, HitTest(signal, signal.ClientSize.Width - 2, signal.ClientSize.Height - 2))
             Assert.Equal(10, HitTest(signal, 2, signal.ClientSize.Height \ 2))
         End Using
@@ -89,19 +88,12 @@ Public Class DisplayTests
 
     <Fact>
     Public Sub SignalWindowShowsTheCourseImageInvertedAndClosesFromItsMenu()
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "course-signal.png")
-        Using bmp As New Bitmap(4, 4)
-            Using g = Graphics.FromImage(bmp)
-                g.Clear(Color.FromArgb(255, 51, 0, 255))
-            End Using
-            bmp.Save(path, Imaging.ImageFormat.Png)
-        End Using
+        Dim path = Ui.OneColourPng("course-signal.png", Color.FromArgb(255, 51, 0, 255))
         Using ui As New Ui(Sub(c)
                                c.CourseImagePath = path
                                c.InvertCourseImage = True
                            End Sub)
-            ui.Main.btnForm3.PerformClick()
-            Dim signal = Ui.Open(Of Form3)()
+            Dim signal = ui.OpenSignal()
             Dim background = DirectCast(Ui.Field(signal, "picBackground"), PictureBox)
             Assert.Equal(Color.FromArgb(255, 204, 255, 0), DirectCast(background.Image, Bitmap).GetPixel(1, 1))
             Dim items = signal.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)().ToArray()

@@ -138,12 +138,10 @@ Public Class MainWindowTests
     <InlineData(0, False)>
     Public Sub SignalCountsDownAndGreenStartsTheClockOnlyInSignalModes(mode As Integer, starts As Boolean)
         Using ui As New Ui(Sub(c) c.MeasureModeIndex = mode)
-            ui.Main.btnForm3.PerformClick()
-            Dim signal = Ui.Open(Of Form3)()
-            Assert.NotNull(signal)
+            Dim signal = ui.OpenSignal()
             ui.Press(Keys.Enter)
             Assert.True(Ui.WaitFor(Function() CBool(Ui.Field(signal, "_isReadyVisible"))))
-            Dim reds = DirectCast(Ui.Field(signal, "pnlReds"), Panel())
+            Dim reds = Ui.RedLamps(signal)
             Assert.True(Ui.WaitFor(Function() reds.All(Function(p) p.BackColor = Color.Red), 6000))
             Assert.Equal("0.000", ui.Main.lblMainDisplay.Text)
             Dim green = DirectCast(Ui.Field(signal, "pnlBlue"), Panel)
@@ -155,9 +153,8 @@ Public Class MainWindowTests
     <Fact>
     Public Sub StopOrSignalDuringTheCountdownAbortsIt()
         Using ui As New Ui(Sub(c) c.MeasureModeIndex = 1)
-            ui.Main.btnForm3.PerformClick()
-            Dim signal = Ui.Open(Of Form3)()
-            Dim reds = DirectCast(Ui.Field(signal, "pnlReds"), Panel())
+            Dim signal = ui.OpenSignal()
+            Dim reds = Ui.RedLamps(signal)
             ui.Press(Keys.Enter)
             Assert.True(Ui.WaitFor(Function() reds(0).BackColor = Color.Red, 5000))
             ui.Press(Keys.Z)
@@ -173,9 +170,8 @@ Public Class MainWindowTests
     <Fact>
     Public Sub StartDuringTheCountdownIsAFalseStart()
         Using ui As New Ui(Sub(c) c.MeasureModeIndex = 1)
-            ui.Main.btnForm3.PerformClick()
-            Dim signal = Ui.Open(Of Form3)()
-            Dim reds = DirectCast(Ui.Field(signal, "pnlReds"), Panel())
+            Dim signal = ui.OpenSignal()
+            Dim reds = Ui.RedLamps(signal)
             ui.Main.txtZekken.Text = "4"
             ui.Press(Keys.Enter)
             Assert.True(Ui.WaitFor(Function() reds(0).BackColor = Color.Red, 5000))

@@ -44,14 +44,8 @@ Public Class SettingsTests
     <Fact>
     Public Sub CourseImageIsPreviewedInvertedAndSentToTheSignalWindow()
         Using ui As New Ui()
-            ui.Main.btnForm3.PerformClick()
-            Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "course-test.png")
-            Using bmp As New Bitmap(8, 8)
-                Using g = Graphics.FromImage(bmp)
-                    g.Clear(Color.FromArgb(255, 10, 200, 30))
-                End Using
-                bmp.Save(path, Imaging.ImageFormat.Png)
-            End Using
+            Dim signal = ui.OpenSignal()
+            Dim path = Ui.OneColourPng("course-test.png", Color.FromArgb(255, 10, 200, 30))
             Dim s = OpenSettings(ui)
             Ui.WithModals(Sub() s.chkSelectImage.Checked = True,
                           Sub(f)
@@ -61,7 +55,7 @@ Public Class SettingsTests
             Assert.Equal(Color.FromArgb(255, 10, 200, 30), DirectCast(s.picPreview.Image, Bitmap).GetPixel(4, 4))
             s.chkInvertImage.Checked = True
             Assert.Equal(Color.FromArgb(255, 245, 55, 225), DirectCast(s.picPreview.Image, Bitmap).GetPixel(4, 4))
-            Dim background = DirectCast(Ui.Field(Ui.Open(Of Form3)(), "picBackground"), PictureBox)
+            Dim background = DirectCast(Ui.Field(signal, "picBackground"), PictureBox)
             Assert.Equal(Color.FromArgb(255, 245, 55, 225), DirectCast(background.Image, Bitmap).GetPixel(4, 4))
             s.btnApply.PerformClick()
             Assert.Equal(path, AppConfig.Load().CourseImagePath)

@@ -103,6 +103,28 @@ Public Class Ui
         If b IsNot Nothing Then b.PerformClick() Else f.Close()
     End Sub
 
+    ''' <summary>Opens the signal window from the main window's button.</summary>
+    Public Function OpenSignal() As Form3
+        Main.btnForm3.PerformClick()
+        Return Open(Of Form3)()
+    End Function
+
+    Public Shared Function RedLamps(signal As Form3) As Panel()
+        Return DirectCast(Field(signal, "pnlReds"), Panel())
+    End Function
+
+    ''' <summary>A picture of one colour, saved as a PNG in the temporary folder.</summary>
+    Public Shared Function OneColourPng(name As String, colour As Color) As String
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), name)
+        Using bmp As New Bitmap(8, 8)
+            Using g = Graphics.FromImage(bmp)
+                g.Clear(colour)
+            End Using
+            bmp.Save(path, Imaging.ImageFormat.Png)
+        End Using
+        Return path
+    End Function
+
     Public Shared Function Open(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
     End Function
