@@ -3,17 +3,6 @@ Imports System.Reflection
 
 Public Class HistoryTests
 
-    Private Shared Sub Run(ui As Ui, car As String, touches As Integer, Optional missed As Boolean = False)
-        ui.Main.txtZekken.Text = car
-        ui.Press(Keys.Space)
-        For i = 1 To touches
-            ui.Press(Keys.Q)
-        Next
-        If missed Then ui.Press(Keys.M)
-        ui.Press(Keys.Z)
-        Assert.True(Ui.WaitFor(Function() ui.Main.lblMainDisplay.Text = "0.000", 3000))
-    End Sub
-
     Private Shared Function Edit(ui As Ui, row As Integer, ParamArray answers As String()) As List(Of String)
         ui.Main.lstHistory.SelectedIndex = row
         Dim i = 0
@@ -28,7 +17,7 @@ Public Class HistoryTests
     <Fact>
     Public Sub EditRecomputesTheTimeAndTheBest()
         Using ui As New Ui(Sub(c) Return)
-            Run(ui, "7", 2)
+            ui.Run("7", 2)
             Dim before = TimeSpan.ParseExact(ui.Main.lstHistory.Items(0).ToString().Split(","c)(1).Substring(6).Trim(), "s\.fff", Nothing)
             Dim asked = Edit(ui, 0, "17", "0", "1")
             Assert.Equal({"7", "2", "0"}, asked.Select(Function(t) t.Split(" "c)(2)))
@@ -44,11 +33,11 @@ Public Class HistoryTests
     <Fact>
     Public Sub EditOfAMissedCourseRowKeepsItAndEmptyCarNumberCancels()
         Using ui As New Ui(Sub(c) Return)
-            Run(ui, "3", 0, missed:=True)
+            ui.Run("3", 0, missed:=True)
             Dim row = ui.Main.lstHistory.Items(0).ToString()
             Edit(ui, 0, "30", "1", "1")
             Assert.Equal(row, ui.Main.lstHistory.Items(0).ToString())
-            Run(ui, "4", 0)
+            ui.Run("4", 0)
             row = ui.Main.lstHistory.Items(0).ToString()
             Assert.Single(Edit(ui, 0, ""))
             Assert.Equal(row, ui.Main.lstHistory.Items(0).ToString())
@@ -58,8 +47,8 @@ Public Class HistoryTests
     <Fact>
     Public Sub RightClickDeletesARowAndTheBestFollows()
         Using ui As New Ui(Sub(c) Return)
-            Run(ui, "1", 0)
-            Run(ui, "2", 1)
+            ui.Run("1", 0)
+            ui.Run("2", 1)
             Dim slowBest = ui.Main.lstHistory.Items(0).ToString().Split(","c)(1).Substring(6).Trim()
             Dim r = ui.Main.lstHistory.GetItemRectangle(1)
             GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ui.Main.lstHistory, {New MouseEventArgs(MouseButtons.Right, 1, r.X + 5, r.Y + 2, 0)})
@@ -78,8 +67,8 @@ Public Class HistoryTests
         Using ui As New Ui(Sub(c) Return)
             Dim said = Ui.WithModals(Sub() ui.Main.btnSaveCSV.PerformClick(), Sub(f) Ui.Answer(f, "OK"))
             Assert.Contains("No history to save.", said.Single())
-            Run(ui, "1", 0)
-            Run(ui, "2", 1)
+            ui.Run("1", 0)
+            ui.Run("2", 1)
             Dim rows = ui.Main.lstHistory.Items.Cast(Of Object)().Select(Function(o) o.ToString()).ToArray()
             Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "laplog-test.csv")
             File.Delete(path)

@@ -34,26 +34,14 @@ Public Class MainWindowTests
         End Using
     End Sub
 
-    Private Shared Sub Run(ui As Ui, car As String, touches As Integer)
-        Assert.True(Ui.WaitFor(Function() ui.Main.btnStart.Enabled AndAlso ui.Main.txtZekken.Enabled))
-        ui.Main.txtZekken.Text = car
-        ui.Press(Keys.Space)
-        For i = 1 To touches
-            ui.Press(Keys.Q)
-        Next
-        Ui.Pump(100)
-        ui.Press(Keys.Z)
-        Assert.True(Ui.WaitFor(Function() ui.Main.lblMainDisplay.Text = "0.000", 3000))
-    End Sub
-
     <Fact>
     Public Sub BestTimeChangesOnlyOnAFasterRun()
         Using ui As New Ui(Sub(c) Return)
-            Run(ui, "1", 2)
+            ui.Run("1", 2)
             Assert.Equal("1", ui.Main.lblBestCarNo.Text)
-            Run(ui, "2", 3)
+            ui.Run("2", 3)
             Assert.Equal("1", ui.Main.lblBestCarNo.Text)
-            Run(ui, "3", 0)
+            ui.Run("3", 0)
             Assert.Equal("3", ui.Main.lblBestCarNo.Text)
             Assert.StartsWith("BEST TIME: 0:00.", ui.Main.lblBestDisplay.Text)
             Assert.Equal(3, ui.Main.lstHistory.Items.Count)

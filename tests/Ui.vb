@@ -65,6 +65,19 @@ Public Class Ui
         Application.DoEvents()
     End Sub
 
+    ''' <summary>One car's run: number, START, touches, an optional miss, STOP, and the hold's end.</summary>
+    Public Sub Run(car As String, touches As Integer, Optional missed As Boolean = False)
+        Assert.True(WaitFor(Function() Main.btnStart.Enabled AndAlso Main.txtZekken.Enabled))
+        Main.txtZekken.Text = car
+        Press(Keys.Space)
+        For i = 1 To touches
+            Press(Keys.Q)
+        Next
+        If missed Then Press(Keys.M)
+        Press(Keys.Z)
+        Assert.True(WaitFor(Function() Main.lblMainDisplay.Text = "0.000", 3000))
+    End Sub
+
     Public Shared Sub ClickOn(c As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
         Application.DoEvents()
