@@ -30,11 +30,7 @@ Public Class Ui
 
     ''' <summary>Lets the program's timers and events run for the given time.</summary>
     Public Shared Sub Pump(ms As Integer)
-        Dim sw = Stopwatch.StartNew()
-        Do
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Loop While sw.ElapsedMilliseconds < ms
+        WaitFor(Function() False, ms)
     End Sub
 
     Public Shared Function WaitFor(condition As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
