@@ -112,19 +112,6 @@ Partial Public Class Form1
     ''' 平滑淡出/淡入所有其他程序的音量
     ''' </summary>
     Private Async Function FadeOthersVolumeAsync(targetLevel As Single, durationMs As Integer) As Task
-        ' 1. 预先获取所有排除进程的 PID
-        ' 包含：所有名字带 "Bouyomi" 的进程（当前程序另行排除）
-
-        ' 搜索所有名字包含 "Bouyomi" 的进程
-        Dim bouyomiProcs = Process.GetProcesses().
-            Where(Function(p)
-                      Return p.ProcessName.IndexOf("Bouyomi", StringComparison.OrdinalIgnoreCase) >= 0
-                  End Function).ToList()
-
-        ' PIDs are read once per fade, so a speech service started during the fade is caught only
-        ' by its display name.
-        Dim procsToExclude As List(Of Integer) = bouyomiProcs.Select(Function(p) p.Id).ToList()
-
         ' 当前程序的 PID
         Dim currentPid As Integer = Process.GetCurrentProcess().Id
 
@@ -133,6 +120,19 @@ Partial Public Class Form1
         Dim delay As Integer = durationMs \ steps
 
         Try
+            ' 1. 预先获取所有排除进程的 PID
+            ' 包含：所有名字带 "Bouyomi" 的进程（当前程序另行排除）
+
+            ' 搜索所有名字包含 "Bouyomi" 的进程
+            Dim bouyomiProcs = Process.GetProcesses().
+                Where(Function(p)
+                          Return p.ProcessName.IndexOf("Bouyomi", StringComparison.OrdinalIgnoreCase) >= 0
+                      End Function).ToList()
+
+            ' PIDs are read once per fade, so a speech service started during the fade is caught only
+            ' by its display name.
+            Dim procsToExclude As List(Of Integer) = bouyomiProcs.Select(Function(p) p.Id).ToList()
+
             Using deviceEnumerator As New MMDeviceEnumerator()
                 Using device = deviceEnumerator.GetDefaultAudioEndpoint(DataFlow.Render, Role.Multimedia)
                     Dim sessions = device.AudioSessionManager.Sessions
