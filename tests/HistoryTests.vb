@@ -72,8 +72,6 @@ Public Class HistoryTests
             Dim rows = ui.Main.lstHistory.Items.Cast(Of Object)().Select(Function(o) o.ToString()).ToArray()
             Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "laplog-test.csv")
             File.Delete(path)
-            ' Mono's dialog opens in the Desktop folder and stops on a box of its own where that is missing.
-            Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
             said = Ui.WithModals(Sub() ui.Main.btnSaveCSV.PerformClick(),
                                  Sub(f)
                                      Dim name = Ui.Controls(f).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList)

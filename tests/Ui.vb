@@ -18,6 +18,9 @@ Public Class Ui
     Public Sub New(Optional settings As Action(Of AppConfig) = Nothing)
         Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
         File.Delete("appconfig.xml")
+        ' Mono's file dialogs open in the Desktop folder when the folder they last used is gone, and
+        ' then stop on a box of their own if Desktop is missing too.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         If settings IsNot Nothing Then
             Dim cfg As New AppConfig With {.ChataTimeSec = 0, .DisplayTimeSec = 1, .SpeakMode = 0}
             settings(cfg)
