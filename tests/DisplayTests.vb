@@ -3,15 +3,10 @@ Imports System.Runtime.InteropServices
 
 Public Class DisplayTests
 
-    Private Shared Function OpenDisplay(ui As Ui) As Form2
-        ui.Main.btnForm2.PerformClick()
-        Return Ui.Open(Of Form2)()
-    End Function
-
     <Fact>
     Public Sub DisplayShowsTheLiveTimeIconsBestFlashAndMissedCourse()
         Using ui As New Ui(Sub(c) Return)
-            Dim display = OpenDisplay(ui)
+            Dim display = ui.OpenDisplay()
             ui.Press(Keys.Space)
             Assert.True(Ui.WaitFor(Function() CStr(Ui.Field(display, "_timeText")) <> "0.000"))
             ui.Press(Keys.W)
@@ -31,7 +26,7 @@ Public Class DisplayTests
     <Fact>
     Public Sub DisplayShowsMeasuringWhenTheTimeShowsOnlyOnStop()
         Using ui As New Ui(Sub(c) c.ShowOnStopOnly = True)
-            Dim display = OpenDisplay(ui)
+            Dim display = ui.OpenDisplay()
             ui.Press(Keys.Space)
             Assert.True(CBool(Ui.Field(display, "_isMeasuringMode")))
             Assert.True(CBool(Ui.Field(display, "_showOnStopOnly")))
@@ -43,28 +38,32 @@ Public Class DisplayTests
     <Fact>
     Public Sub DisplayMenuClosesItAndItsMenuMaximises()
         Using ui As New Ui()
-            Dim display = OpenDisplay(ui)
+            Dim display = ui.OpenDisplay()
             Dim items = display.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)().ToArray()
             Assert.Equal({"Maximize / Restore", "Close"}, items.Select(Function(i) i.Text))
             items(1).PerformClick()
             Assert.True(display.IsDisposed)
             ' A new one opens from the main window after the old one closed.
-            Assert.NotNull(OpenDisplay(ui))
+            Assert.NotNull(ui.OpenDisplay())
         End Using
     End Sub
 
     Private Shared Function HitTest(f As Form, x As Integer, y As Integer) As Integer
         Dim p = f.PointToScreen(New Point(x, y))
-        Dim m = Message.Create(f.Handle, &H84, IntPtr.Zero, New IntPtr((p.Y << 16) Or (p.X And &HFFFF)))
+        Return WndProc(f, Message.Create(f.Handle, &H84, IntPtr.Zero, New IntPtr((p.Y << 16) Or (p.X And &HFFFF)))).Result.ToInt32()
+    End Function
+
+    ''' <summary>A window message handled by the window's own WndProc; returns it as the window left it.</summary>
+    Private Shared Function WndProc(f As Form, m As Message) As Message
         Dim args As Object() = {m}
         f.GetType().GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, args)
-        Return DirectCast(args(0), Message).Result.ToInt32()
+        Return DirectCast(args(0), Message)
     End Function
 
     <Fact>
     Public Sub BorderlessWindowsResizeFromTheirEdgesAndTheDisplayDragsAndKeepsItsShape()
         Using ui As New Ui()
-            Dim display = OpenDisplay(ui)
+            Dim display = ui.OpenDisplay()
             Dim w = display.ClientSize.Width, h = display.ClientSize.Height
             Assert.Equal(13, HitTest(display, 2, 2))
             Assert.Equal(11, HitTest(display, w - 2, h \ 2))
@@ -74,8 +73,7 @@ Public Class DisplayTests
             Dim rc = Marshal.AllocHGlobal(16)
             Try
                 Marshal.StructureToPtr(New Form2.RECT With {.Left = 0, .Top = 0, .Right = 1600, .Bottom = 500}, rc, False)
-                Dim args As Object() = {Message.Create(display.Handle, 532, IntPtr.Zero, rc)}
-                display.GetType().GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(display, args)
+                WndProc(display, Message.Create(display.Handle, 532, IntPtr.Zero, rc))
                 Assert.Equal(900, Marshal.PtrToStructure(Of Form2.RECT)(rc).Bottom)
             Finally
                 Marshal.FreeHGlobal(rc)

@@ -1,12 +1,11 @@
 Imports System.IO
-Imports System.Reflection
 
 Public Class HistoryTests
 
     Private Shared Function Edit(ui As Ui, row As Integer, ParamArray answers As String()) As List(Of String)
         ui.Main.lstHistory.SelectedIndex = row
         Dim i = 0
-        Return Ui.WithModals(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ui.Main.lstHistory, {EventArgs.Empty}),
+        Return Ui.WithModals(Sub() Ui.Raise(ui.Main.lstHistory, "OnDoubleClick", EventArgs.Empty),
                              Sub(f)
                                  Ui.Controls(f).OfType(Of TextBox)().First().Text = answers(i)
                                  i += 1
@@ -51,7 +50,7 @@ Public Class HistoryTests
             ui.Run("2", 1)
             Dim slowBest = ui.Main.lstHistory.Items(0).ToString().Split(","c)(1).Substring(6).Trim()
             Dim r = ui.Main.lstHistory.GetItemRectangle(1)
-            GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ui.Main.lstHistory, {New MouseEventArgs(MouseButtons.Right, 1, r.X + 5, r.Y + 2, 0)})
+            Ui.Raise(ui.Main.lstHistory, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, r.X + 5, r.Y + 2, 0))
             Assert.True(ui.Main.ContextMenuStrip1.Visible)
             Assert.Equal(1, ui.Main.lstHistory.SelectedIndex)
             Dim asked = Ui.WithModals(Sub() ui.Main.この履歴を削除ToolStripMenuItem.PerformClick(), Sub(f) Ui.Answer(f, "Yes"))
@@ -74,7 +73,7 @@ Public Class HistoryTests
             File.Delete(path)
             said = Ui.WithModals(Sub() ui.Main.btnSaveCSV.PerformClick(),
                                  Sub(f)
-                                     Dim name = Ui.Controls(f).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList)
+                                     Dim name = Ui.FileNameBox(f)
                                      If name IsNot Nothing Then
                                          name.Text = path
                                          Ui.Answer(f, "Save")

@@ -174,8 +174,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub SplitIsShownAgainstTheBestSplit()
         Using ui As New Ui(Sub(c) Return)
-            ui.Main.btnForm2.PerformClick()
-            Dim display = Ui.Open(Of Form2)()
+            Dim display = ui.OpenDisplay()
             ui.Press(Keys.Space)
             Ui.Pump(200)
             ui.Press(Keys.X)

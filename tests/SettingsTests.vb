@@ -2,17 +2,10 @@ Imports System.IO
 
 Public Class SettingsTests
 
-    Private Shared Function OpenSettings(ui As Ui) As Form4
-        ui.Main.btnOpenConfig.PerformClick()
-        Dim settings = Ui.Open(Of Form4)()
-        Assert.Same(ui.Main, settings.Owner)
-        Return settings
-    End Function
-
     <Fact>
     Public Sub SettingsTabSaveWritesTheFileAndTheMainWindowUsesIt()
         Using ui As New Ui()
-            Dim s = OpenSettings(ui)
+            Dim s = ui.OpenSettings()
             Assert.True(s.rbWindows.Checked)
             Assert.Equal("Your time is,", s.txtPhrase.Text)
             s.rbBouyomi.Checked = True
@@ -46,10 +39,10 @@ Public Class SettingsTests
         Using ui As New Ui()
             Dim signal = ui.OpenSignal()
             Dim path = Ui.OneColourPng("course-test.png", Color.FromArgb(255, 10, 200, 30))
-            Dim s = OpenSettings(ui)
+            Dim s = ui.OpenSettings()
             Ui.WithModals(Sub() s.chkSelectImage.Checked = True,
                           Sub(f)
-                              Ui.Controls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = path
+                              Ui.FileNameBox(f).Text = path
                               Ui.Answer(f, "Open")
                           End Sub)
             Assert.Equal(Color.FromArgb(255, 10, 200, 30), DirectCast(s.picPreview.Image, Bitmap).GetPixel(4, 4))
@@ -66,7 +59,7 @@ Public Class SettingsTests
     <Fact>
     Public Sub KeyTabRefusesAKeyInUseTakesAFreeOneAndRestoresDefaults()
         Using ui As New Ui()
-            Dim s = OpenSettings(ui)
+            Dim s = ui.OpenSettings()
             s.TabControl1.SelectedIndex = 1
             Dim said = Ui.WithModals(Sub() Ui.SendKey(s.txtStart, Keys.Z), Sub(f) Ui.Answer(f, "OK"))
             Assert.Contains("The [Z] key is already being used for another function.", said.Single())
@@ -107,7 +100,7 @@ Public Class SettingsTests
     <Fact>
     Public Sub DisplayAndSignalWindowsOpenOnceAndClose()
         Using ui As New Ui()
-            Dim s = OpenSettings(ui)
+            Dim s = ui.OpenSettings()
             s.btnOpenForm2.PerformClick()
             s.btnOpenForm3.PerformClick()
             Dim display = Ui.Open(Of Form2)()

@@ -169,8 +169,7 @@ Public Class SpeechTests
     <Fact>
     Public Sub WebsiteLinkSaysSoWhenNoBrowserOpens()
         Using ui As New Ui()
-            ui.Main.btnOpenConfig.PerformClick()
-            Dim settings = Ui.Open(Of Form4)()
+            Dim settings = ui.OpenSettings()
             Dim said = Ui.WithModals(Sub() Ui.ClickOn(settings.Label27), Sub(f) Ui.Answer(f, "OK"))
             ' Here no browser is installed, so the program says the page could not be opened.
             Assert.Contains("ページを開けませんでした。", said.Single())

@@ -12,15 +12,20 @@ Public Class Ui
     Public ReadOnly Main As Form1
 
     ''' <summary>
+    ''' Mono's file dialogs open in the Desktop folder when the folder they last used is gone, and
+    ''' then stop on a box of their own if Desktop is missing too.
+    ''' </summary>
+    Shared Sub New()
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
+    End Sub
+
+    ''' <summary>
     ''' With no settings the start is a first run. Settings given are saved as appconfig.xml
     ''' first, on top of no chatter guard, a 1 s result hold and no speech, to keep runs short.
     ''' </summary>
     Public Sub New(Optional settings As Action(Of AppConfig) = Nothing)
         Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
         File.Delete("appconfig.xml")
-        ' Mono's file dialogs open in the Desktop folder when the folder they last used is gone, and
-        ' then stop on a box of their own if Desktop is missing too.
-        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         If settings IsNot Nothing Then
             Dim cfg As New AppConfig With {.ChataTimeSec = 0, .DisplayTimeSec = 1, .SpeakMode = 0}
             settings(cfg)
@@ -53,13 +58,12 @@ Public Class Ui
 
     ''' <summary>A key pressed in a control: the form's command keys first, then KeyDown.</summary>
     Public Shared Sub SendKey(target As Control, key As Keys)
-        Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
         Dim m = Message.Create(target.Handle, &H100, New IntPtr(key), IntPtr.Zero)
         Dim form = target.FindForm()
-        If Not CBool(GetType(Form).GetMethod("ProcessCmdKey", flags).Invoke(form, New Object() {m, key})) Then
+        If Not CBool(GetType(Form).GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, New Object() {m, key})) Then
             Dim e As New KeyEventArgs(key)
-            If form.KeyPreview AndAlso form IsNot target Then GetType(Control).GetMethod("OnKeyDown", flags).Invoke(form, {e})
-            If Not e.Handled Then GetType(Control).GetMethod("OnKeyDown", flags).Invoke(target, {e})
+            If form.KeyPreview AndAlso form IsNot target Then Raise(form, "OnKeyDown", e)
+            If Not e.Handled Then Raise(target, "OnKeyDown", e)
         End If
         Application.DoEvents()
     End Sub
@@ -78,8 +82,13 @@ Public Class Ui
     End Sub
 
     Public Shared Sub ClickOn(c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+        Raise(c, "OnClick", EventArgs.Empty)
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>Raises a control's event through its protected On method, as the control itself does.</summary>
+    Public Shared Sub Raise(c As Control, method As String, e As EventArgs)
+        c.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {e})
     End Sub
 
     ''' <summary>
@@ -121,6 +130,20 @@ Public Class Ui
         Return Open(Of Form3)()
     End Function
 
+    ''' <summary>Opens the display window from the main window's button.</summary>
+    Public Function OpenDisplay() As Form2
+        Main.btnForm2.PerformClick()
+        Return Open(Of Form2)()
+    End Function
+
+    ''' <summary>Opens the settings window from the main window's button; the main window owns it.</summary>
+    Public Function OpenSettings() As Form4
+        Main.btnOpenConfig.PerformClick()
+        Dim settings = Open(Of Form4)()
+        Assert.Same(Main, settings.Owner)
+        Return settings
+    End Function
+
     Public Shared Function RedLamps(signal As Form3) As Panel()
         Return DirectCast(Field(signal, "pnlReds"), Panel())
     End Function
@@ -145,6 +168,11 @@ Public Class Ui
     Public Shared Function Field(o As Object, name As String) As Object
         Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
         Return If(CObj(o.GetType().GetField(name, flags)?.GetValue(o)), o.GetType().GetProperty(name, flags).GetValue(o))
+    End Function
+
+    ''' <summary>The file name box of Mono's file dialog, or Nothing in another window.</summary>
+    Public Shared Function FileNameBox(f As Form) As ComboBox
+        Return Controls(f).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList)
     End Function
 
     Public Shared Function Controls(c As Control) As IEnumerable(Of Control)

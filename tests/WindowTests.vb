@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class WindowTests
 
     <Fact>
@@ -9,7 +7,7 @@ Public Class WindowTests
             Assert.True(Ui.WaitFor(Function() ui.Main.Width = 1200, 3000))
             Assert.True(ui.Main.txtPhrase10.Visible)
             ui.Main.txtPhrase3.Text = "Next rider please"
-            GetType(Control).GetMethod("OnLeave", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ui.Main.txtPhrase3, {EventArgs.Empty})
+            Ui.Raise(ui.Main.txtPhrase3, "OnLeave", EventArgs.Empty)
             Assert.Equal("Next rider please", GymkhanaLapTimer.My.MySettings.Default.Phrase3)
             ui.Main.chkKaki.Checked = True
             Assert.True(ui.Main.lblInputStatus.Visible)
@@ -26,12 +24,11 @@ Public Class WindowTests
     <Fact>
     Public Sub CloseSavesTheSettingsAndFocusLossWarns()
         Using ui As New Ui()
-            Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
-            GetType(Form).GetMethod("OnDeactivate", flags).Invoke(ui.Main, {EventArgs.Empty})
+            Ui.Raise(ui.Main, "OnDeactivate", EventArgs.Empty)
             Dim alert = DirectCast(Ui.Field(ui.Main, "pnlFocusAlert"), Panel)
             Assert.True(alert.Visible)
             Assert.Contains("Keyboard Inactive", alert.Controls(0).Text)
-            GetType(Form).GetMethod("OnActivated", flags).Invoke(ui.Main, {EventArgs.Empty})
+            Ui.Raise(ui.Main, "OnActivated", EventArgs.Empty)
             Assert.False(alert.Visible)
             ui.Main.currentConfig.SpeakPhrase = "Closing time"
             ui.Main.btnClose.PerformClick()
