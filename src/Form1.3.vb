@@ -69,7 +69,7 @@ Partial Public Class Form1
         If isShowingResult Then Return
         ' The stop tick is read before any sound or UI work, so that work does not lengthen the
         ' measured time.
-        Dim stopTick = masterSW.ElapsedTicks
+        Dim stopTick = masterSW.Elapsed.Ticks
         Dim ts As TimeSpan = New TimeSpan(stopTick - startTick1)
 
         ' Zero means no car is on course in the first slot. Timer1_Tick and the button logic test
@@ -244,7 +244,7 @@ Partial Public Class Form1
                 lblNextIndicator.ForeColor = Color.White
                 Dim nextZ = If(isShowingResult, If(String.IsNullOrWhiteSpace(tempZekken), "--", tempZekken), If(String.IsNullOrWhiteSpace(currentZekken_Next), "--", currentZekken_Next))
                 ' A car flagged but not yet started shows zero elapsed.
-                Dim elapsedTick = If(startTick2 > 0, masterSW.ElapsedTicks - startTick2, 0L)
+                Dim elapsedTick = If(startTick2 > 0, masterSW.Elapsed.Ticks - startTick2, 0L)
                 Dim tsNext As TimeSpan = New TimeSpan(elapsedTick)
                 Dim ns = If((isDQ_Next OrElse isFoulStart_Next), $"No.{nextZ} ON COURSE : -:--.---", $"No.{nextZ} ON COURSE : " & tsNext.ToString("m\:ss\.fff"))
                 If lblNextIndicator.Text <> ns Then
@@ -300,7 +300,7 @@ Partial Public Class Form1
                 nextMainColor = Color.White
             End If
         ElseIf startTick1 > 0 OrElse swOffset.Ticks > 0 Then
-            Dim elapsed = If(startTick1 > 0, masterSW.ElapsedTicks - startTick1, 0L)
+            Dim elapsed = If(startTick1 > 0, masterSW.Elapsed.Ticks - startTick1, 0L)
             Dim ts As TimeSpan = New TimeSpan(elapsed + swOffset.Ticks)
             ' Under one minute the minutes field is dropped, e.g. 45.123. From one minute on it
             ' shows as 1:05.432.
@@ -442,7 +442,7 @@ Partial Public Class Form1
         ' 計測中なら、表示を維持（補正なし版）
         If startTick1 > 0 OrElse isDQ OrElse isFoulStart Then
             ' 前走の実測値（DQ/フライングならハイフン）を表示
-            Dim elapsed = masterSW.ElapsedTicks - startTick1
+            Dim elapsed = masterSW.Elapsed.Ticks - startTick1
             Dim ts As TimeSpan = New TimeSpan(elapsed)
             Dim resStr As String = If(isDQ OrElse isFoulStart, "-:--.---", If(ts.TotalMinutes < 1, ts.ToString("s\.fff"), ts.ToString("m\:ss\.fff")))
             lblMainDisplay.ForeColor = If(isDQ OrElse isFoulStart, Color.Red, Color.White)
@@ -512,7 +512,7 @@ Partial Public Class Form1
             isShowingResult = False
         End If
 
-        Dim stopTick = masterSW.ElapsedTicks
+        Dim stopTick = masterSW.Elapsed.Ticks
         Dim ts As TimeSpan = New TimeSpan(stopTick - startTick1)
 
         startTick1 = 0

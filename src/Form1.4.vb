@@ -144,8 +144,11 @@ Partial Public Class Form1
 
         ' --- 2. グローバル変数の更新 ---
         ' 現在のカウントを更新（次の走行のカウントを減らす場合を考慮し、入力された値で上書き）
-        p1Count = newP1
-        p2Count = newP2
+        ' A car being timed keeps its own counts; the edited row's counts only show while idle.
+        If startTick1 = 0 AndAlso startTick2 = 0 Then
+            p1Count = newP1
+            p2Count = newP2
+        End If
         UpdatePenaltyDisplay() ' 画面の回数表示を更新
 
         ' --- 3. リストの更新 ---

@@ -409,7 +409,7 @@ Partial Public Class Form1
             Return
         End If
         If startTick1 <> 0 AndAlso startTick2 <= 0 AndAlso Not isShowingResult Then
-            Dim diff As Long = masterSW.ElapsedTicks - startTick1
+            Dim diff As Long = masterSW.Elapsed.Ticks - startTick1
             ' New TimeSpan reads diff as 100-nanosecond ticks, and swOffset is then added on top
             ' of the elapsed part.
             tempSplit = New TimeSpan(diff).Add(swOffset)
@@ -421,12 +421,12 @@ Partial Public Class Form1
                 Dim gap As TimeSpan = tempSplit - bestSplitTimeSpan
                 If gap.TotalSeconds <= 0 Then
                     ' Custom TimeSpan formats never print a sign, so the minus is added by hand.
-                    ' "s" is only the seconds component: a -1.234 s gap shows "-1.234", but a 61.5
-                    ' s gap shows "+1.500". A gap of exactly zero shows "-0.000" in red.
-                    diffText = "-" & gap.ToString("s\.fff")
+                    ' A -1.234 s gap shows "-1.234" and a 61.5 s gap "+1:01.500". A gap of
+                    ' exactly zero shows "-0.000" in red.
+                    diffText = "-" & GetFormattedTime(gap.Duration())
                     diffColor = Color.Red
                 Else
-                    diffText = "+" & gap.ToString("s\.fff")
+                    diffText = "+" & GetFormattedTime(gap)
                     diffColor = Color.Blue
                 End If
             Else
@@ -436,7 +436,7 @@ Partial Public Class Form1
             End If
             ' The sound plays even when Form2 is closed; only the on-screen effect needs it.
             PlayPoSE() ' 効果音
-            If frm2 IsNot Nothing AndAlso Not frm2.IsDisposed Then frm2.ShowSplitEffect(tempSplit.ToString("s\.fff"), diffText, diffColor)
+            If frm2 IsNot Nothing AndAlso Not frm2.IsDisposed Then frm2.ShowSplitEffect(GetFormattedTime(tempSplit), diffText, diffColor)
         End If
     End Sub
 
@@ -480,11 +480,11 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' SuspendLayout here is matched by ResumeLayout in Timer2_Tick once the target width is
-    ''' reached.
+    ''' reached. A click while the slide still runs suspends nothing more.
     ''' </summary>
     Private Sub btnExpand_Click(sender As Object, e As EventArgs) Handles btnExpand.Click
         '一括設定中はレイアウトの再計算を後回しにする
-        Me.SuspendLayout()
+        If Not Timer2.Enabled Then Me.SuspendLayout()
         ' At 885 or narrower the form expands. Any wider width, including one mid-animation,
         ' collapses.
         If Me.Width <= NormalWidth Then

@@ -132,7 +132,7 @@ Partial Public Class Form1
                 ' startTick1 = 0 means no run is timing, so the tick is forced to at least 1; a
                 ' false start right as the master stopwatch begins would otherwise read as "not
                 ' started".
-                startTick1 = Math.Max(1, masterSW.ElapsedTicks)
+                startTick1 = Math.Max(1, masterSW.Elapsed.Ticks)
 
                 isFoulStart = True
                 isDQ = True
@@ -167,7 +167,7 @@ Partial Public Class Form1
 
             ElseIf Not isFoulStart_Next Then
                 ' Next側（前の計測中に押した場合）
-                startTick2 = Math.Max(1, masterSW.ElapsedTicks)
+                startTick2 = Math.Max(1, masterSW.Elapsed.Ticks)
 
                 isFoulStart_Next = True
                 isDQ_Next = True
@@ -236,7 +236,7 @@ Partial Public Class Form1
             StartMeasure()
         ElseIf startTick2 = 0 Then
             ' 1. 次の計測の状態をセット
-            startTick2 = masterSW.ElapsedTicks
+            startTick2 = masterSW.Elapsed.Ticks
             isNewBest = False
             isDQ_Next = False
             isFoulStart_Next = False
@@ -288,7 +288,7 @@ Partial Public Class Form1
                 currentZekken = txtZekken.Text.Trim()
             End If
 
-            startTick1 = masterSW.ElapsedTicks
+            startTick1 = masterSW.Elapsed.Ticks
 
             ' メイン表示の初期セットアップ
             Dim goalMsg As String = If(isEnglish, "Waiting for goal:", "ゴール待ち:") : Dim noneMsg As String = If(isEnglish, "None", "未入力")
@@ -299,7 +299,7 @@ Partial Public Class Form1
 
         Else
             ' 2. 計測中に再開始ボタンを押した場合 (Next側の開始)
-            startTick2 = masterSW.ElapsedTicks
+            startTick2 = masterSW.Elapsed.Ticks
             isDQ_Next = False
             isFoulStart_Next = False
             p1Count_Next = 0

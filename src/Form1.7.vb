@@ -217,6 +217,8 @@ Partial Public Class Form1
             Dim customChimePath = currentConfig.CustomChimePath
 
             Await Task.Run(Sub() PlayChime(useCustomChime, customChimePath))
+            ' With speech off no speech follows to restore the others' volume, so it is restored here.
+            If currentConfig.SpeakMode = 0 Then Await FadeOthersVolumeAsync(1.0F, 1000)
         End If
 
         ' Not awaited; the click handler returns while the speech is still running.

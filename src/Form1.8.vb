@@ -160,9 +160,9 @@ Partial Public Class Form1
                             '----------------------------------------
                             '４）最初の計測開始
                         ElseIf startTick2 = 0 Then
-                            ' These are Stopwatch ticks, so divide by Stopwatch.Frequency to get
-                            ' time. At a Frequency of 10,000,000, 1.5 s is 15,000,000 ticks.
-                            startTick2 = masterSW.ElapsedTicks     '高精度スタートタイムを確定
+                            ' These are TimeSpan ticks of 100 ns, whatever Stopwatch.Frequency is:
+                            ' 1.5 s is 15,000,000 ticks.
+                            startTick2 = masterSW.Elapsed.Ticks     '高精度スタートタイムを確定
                             ' フラグリセット
                             isDQ_Next = False
                             isFoulStart_Next = False

@@ -47,6 +47,8 @@ Public Class Form2
     Private _splitDiffText As String = ""
     Private _splitBackColor As Color = Color.Transparent
     Private WithEvents tmrSplitHide As New Timer With {.Interval = 3000}
+    ''' <summary>Counts the best and DQ effects shown, so a cleanup ends only its own effect.</summary>
+    Private _effectCount As Integer = 0
 
     Public Sub SetShowOnStopOnly(value As Boolean)
         _showOnStopOnly = value
@@ -214,7 +216,8 @@ Public Class Form2
         _flashVisible = True
         _isEffectActive = True ' ★エフェクト有効化
         tmrEffectFlash.Start()
-        ' Each call starts its own 5 second cleanup.
+        ' Each call starts its own 5 second cleanup, which a later effect makes do nothing.
+        _effectCount += 1
         EffectCleanupAsync()
     End Sub
 
@@ -223,6 +226,7 @@ Public Class Form2
         _isDQMode = True
         _effectText = msg
         _effectColor = col
+        _effectCount += 1
 
         ' DQ表示時に背景を黒に戻す
         Me.BackColor = Color.Black
@@ -538,8 +542,9 @@ Public Class Form2
         ' 枠以外の領域はキャプション (2) として扱い、ドラッグ移動を可能にする
         If m.Msg = WM_NCHITTEST Then
             ' LParam packs the cursor's screen position, X in the low 16 bits and Y in the high 16
-            ' bits. It is converted to client coordinates so it can be compared with ClientSize.
-            Dim pos As Point = Me.PointToClient(New Point(m.LParam.ToInt32() And 65535, m.LParam.ToInt32() >> 16))
+            ' bits, each signed; Point(Int32) keeps their signs. It is converted to client
+            ' coordinates so it can be compared with ClientSize.
+            Dim pos As Point = Me.PointToClient(New Point(CInt(m.LParam.ToInt64() << 32 >> 32)))
             Dim border As Integer = 15
             ' hit stays 0 when the point is inside the 15 px border on no side, and the hit > 0
             ' test below depends on that. Corners are checked before edges so they win.
@@ -654,7 +659,9 @@ Public Class Form2
     ''' Awaiting on the UI thread resumes on the UI thread.
     ''' </summary>
     Private Async Sub EffectCleanupAsync()
+        Dim effect As Integer = _effectCount
         Await Task.Delay(5000) ' 5秒間表示を保持
+        If effect <> _effectCount Then Return
 
         ' フラグのリセット
         tmrEffectFlash.Stop()

@@ -23,8 +23,9 @@ Public Class Form3
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         If m.Msg = WM_NCHITTEST Then
             ' LParam carries the cursor's screen position, x in the low 16 bits and y in the high
-            ' bits, so it is converted to client coordinates before testing against the edges.
-            Dim screenPoint As Point = Me.PointToClient(New Point(m.LParam.ToInt32() And &HFFFF, m.LParam.ToInt32() >> 16))
+            ' bits, each signed, so it is converted to client coordinates before testing against
+            ' the edges.
+            Dim screenPoint As Point = Me.PointToClient(New Point(CInt(m.LParam.ToInt64() << 32 >> 32)))
             Dim hitThreshold As Integer = 15
             ' Corners are tested before plain edges, so a 15-pixel square at each corner gives
             ' diagonal resizing on this borderless window.
@@ -275,7 +276,7 @@ Public Class Form3
                 g.DrawString(showText, fallbackFont, textBrush, 10, 10)
             End Using
         Finally
-            If _isFoulVisible AndAlso TypeOf textBrush Is Drawing.SolidBrush Then
+            If _isFoulVisible AndAlso TypeOf textBrush Is Drawing.SolidBrush AndAlso textBrush IsNot Brushes.Red Then
                 textBrush.Dispose()
             End If
         End Try
@@ -359,13 +360,14 @@ Public Class Form3
         End If
     End Sub
     Public Async Sub GoSignal(displayTimeSec As Decimal)
-        ctsSignal?.Cancel()
-        ctsSignal = New CancellationTokenSource()
-        Dim token = ctsSignal.Token
         If Me.InvokeRequired Then
             Me.Invoke(Sub() GoSignal(displayTimeSec))
             Return
         End If
+        ctsSignal?.Cancel()
+        Dim cts As New CancellationTokenSource()
+        ctsSignal = cts
+        Dim token = ctsSignal.Token
         Try
             picBackground.Visible = False
             picMessage.Visible = False
@@ -383,8 +385,9 @@ Public Class Form3
             End If
         Catch
         Finally
-            ctsSignal?.Dispose()
-            ctsSignal = Nothing
+            ' A later call may have put its own source here meanwhile; that one stays.
+            cts.Dispose()
+            If ctsSignal Is cts Then ctsSignal = Nothing
         End Try
     End Sub
 

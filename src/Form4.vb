@@ -306,7 +306,7 @@ Public Class Form4
                                 If originalImage IsNot Nothing Then originalImage.Dispose()
                                 originalImage = New Bitmap(tmp.Width, tmp.Height, PixelFormat.Format32bppArgb)
                                 Using g As Graphics = Graphics.FromImage(originalImage)
-                                    g.DrawImage(tmp, 0, 0)
+                                    g.DrawImage(tmp, 0, 0, tmp.Width, tmp.Height)
                                 End Using
                             End Using
                         End Using
@@ -700,6 +700,9 @@ Public Class Form4
                         End Using
                         picPreview.Image = CType(originalImage.Clone(), Image)
                     Catch ex As Exception
+                        ' A picture that can't be read leaves no preview and no path to save.
+                        picPreview.Image = Nothing
+                        _lastSelectedPath = ""
                         MessageBox.Show("Image Load Error: " & ex.Message)
                     End Try
 

@@ -20,6 +20,10 @@ Public Class DisplayTests
             ui.Press(Keys.M)
             Assert.True(CBool(Ui.Field(display, "_isDQMode")))
             Assert.Equal("Missed Course", Ui.Field(display, "_effectText"))
+            ' The best effect's end, five seconds after it, leaves the later miss flashing.
+            Ui.Pump(4500)
+            Assert.Equal("Missed Course", Ui.Field(display, "_effectText"))
+            Assert.True(DirectCast(Ui.Field(display, "tmrEffectFlash"), Timer).Enabled)
         End Using
     End Sub
 

@@ -26,6 +26,13 @@ Public Class HistoryTests
             Assert.Equal($"Car No.: 17 ,Time: {expected:m\:ss\.fff} ,", row.Substring(0, row.IndexOf("Logged")))
             Assert.EndsWith(",Touch: 0 ,Fall: 1", row)
             Assert.Equal($"BEST TIME: {expected:m\:ss\.fff}", ui.Main.lblBestDisplay.Text)
+            ' An edit while a car is timed leaves that car's own counts.
+            ui.Main.txtZekken.Text = "8"
+            ui.Press(Keys.Space)
+            ui.Press(Keys.Q)
+            Edit(ui, 0, "17", "2", "2")
+            ui.Press(Keys.Z)
+            Assert.Matches("^Car No.: 8 ,.*,Touch: 1 ,Fall: 0$", ui.Main.lstHistory.Items(0).ToString())
         End Using
     End Sub
 

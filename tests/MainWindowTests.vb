@@ -194,6 +194,14 @@ Public Class MainWindowTests
             ui.Press(Keys.W)
             ui.Press(Keys.Z)
             Assert.Equal(bestSplit, ui.Main.lblBestSplit.Text)
+            ' A split over a minute after the start shows its minutes; the run's offset stands in
+            ' for the minute waited.
+            Assert.True(Ui.WaitFor(Function() ui.Main.lblMainDisplay.Text = "0.000", 3000))
+            ui.Press(Keys.Space)
+            GetType(Form1).GetField("swOffset", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(ui.Main, TimeSpan.FromSeconds(70))
+            ui.Press(Keys.X)
+            Assert.Matches("^1:10\.[0-9]{3}$", CStr(Ui.Field(display, "_splitTimeText")))
+            Assert.Matches("^\+1:[0-9]{2}\.[0-9]{3}$", CStr(Ui.Field(display, "_splitDiffText")))
         End Using
     End Sub
 

@@ -53,6 +53,21 @@ Public Class SettingsTests
             s.btnApply.PerformClick()
             Assert.Equal(path, AppConfig.Load().CourseImagePath)
             Assert.True(AppConfig.Load().InvertCourseImage)
+            ' A file that is no picture is refused, and its path is not saved.
+            Dim bad = IO.Path.Combine(IO.Path.GetTempPath(), "course-bad.png")
+            File.WriteAllText(bad, "not a picture")
+            s = ui.OpenSettings()
+            s.chkSelectImage.Checked = False
+            Dim said = Ui.WithModals(Sub() s.chkSelectImage.Checked = True,
+                                     Sub(f)
+                                         If Ui.FileNameBox(f) Is Nothing Then Ui.Answer(f, "OK") : Return
+                                         Ui.FileNameBox(f).Text = bad
+                                         Ui.Answer(f, "Open")
+                                     End Sub)
+            Assert.Contains(said, Function(t) t.Contains("Image Load Error"))
+            Assert.Null(s.picPreview.Image)
+            s.btnApply.PerformClick()
+            Assert.Equal("", AppConfig.Load().CourseImagePath)
         End Using
     End Sub
 
@@ -109,6 +124,12 @@ Public Class SettingsTests
             Assert.NotNull(signal)
             s.btnOpenForm2.PerformClick()
             Assert.Single(Application.OpenForms.OfType(Of Form2)())
+            ' The signal window opened from here draws its false-start text in the shared red.
+            signal.ShowFoulText(True)
+            DirectCast(Ui.Field(signal, "picMessage"), PictureBox).Refresh()
+            Using bmp As New Bitmap(1, 1), g = Graphics.FromImage(bmp)
+                g.FillRectangle(Brushes.Red, 0, 0, 1, 1)
+            End Using
             ' Maximising needs a window manager, which Xvfb alone lacks: the buttons only run.
             s.btnMaximizeForm2.PerformClick()
             s.btnMaximizeForm3.PerformClick()

@@ -18,6 +18,14 @@ Public Class WindowTests
             Assert.False(ui.Main.lblInputStatus.Visible)
             ui.Main.btnExpand.PerformClick()
             Assert.True(Ui.WaitFor(Function() ui.Main.Width = 885, 3000))
+            ' A second click while the window still slides leaves its layout working after.
+            ui.Main.btnExpand.PerformClick()
+            ui.Main.btnExpand.PerformClick()
+            Assert.True(Ui.WaitFor(Function() ui.Main.Width = 1200, 3000))
+            Dim laidOut = False
+            AddHandler ui.Main.Layout, Sub() laidOut = True
+            ui.Main.PerformLayout()
+            Assert.True(laidOut)
         End Using
     End Sub
 
