@@ -480,6 +480,8 @@ Partial Public Class Form1
 
     Private Sub UpdatePenaltyDisplay()
 
+        ' The icons are disposed, not only removed, so their window handles are freed.
+        For Each pb As Control In {flowP1Icons, flowP2Icons, flowP1NextIcons, flowP2NextIcons}.SelectMany(Function(p) p.Controls.Cast(Of Control)()).ToList() : pb.Dispose() : Next
         flowP1Icons.Controls.Clear()
         flowP2Icons.Controls.Clear()
 
@@ -502,11 +504,11 @@ Partial Public Class Form1
 
         If startTick2 > 0 OrElse isDQ_Next OrElse isFoulStart_Next OrElse (isShowingResult AndAlso startTick1 > 0) Then
 
-            Dim nextP1 = If(isShowingResult, p1Count, p1Count_Next)
-            Dim nextP2 = If(isShowingResult, p2Count, p2Count_Next)
+            Dim nextP1 = If(isShowingResult AndAlso startTick2 = 0, p1Count, p1Count_Next)
+            Dim nextP2 = If(isShowingResult AndAlso startTick2 = 0, p2Count, p2Count_Next)
 
             ' 常に更新（ループ中途表示でタッチ・転倒が0の時に消すため）
-            If Not isShowingResult Then
+            If startTick2 > 0 OrElse Not isShowingResult Then
                 If startTick2 > 0 OrElse p1Count_Next > 0 OrElse p2Count_Next > 0 Then
                     AddIconsToPanel(flowP1NextIcons, My.Resources.Resource1.icon_touch, nextP1, New Size(25, 25))
                     AddIconsToPanel(flowP2NextIcons, My.Resources.Resource1.icon_fall, nextP2, New Size(25, 25))

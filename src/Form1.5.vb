@@ -446,6 +446,7 @@ Partial Public Class Form1
         dlg.Owner = Me
         dlg.InitialTabIndex = 2
         dlg.ShowDialog()
+        dlg.Dispose()
     End Sub
 
     Private Sub btnExpand_Paint(sender As Object, e As PaintEventArgs) Handles btnExpand.Paint
@@ -472,6 +473,7 @@ Partial Public Class Form1
             Dim rect As New RectangleF(-btn.Height / 2, -btn.Width / 2, btn.Height, btn.Width)
             e.Graphics.DrawString(s, btn.Font, brush, rect, sf)
         End Using
+        sf.Dispose()
         ' 座標系をリセット
         e.Graphics.ResetTransform()
     End Sub

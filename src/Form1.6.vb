@@ -271,7 +271,8 @@ Partial Public Class Form1
         SendMessage(lblMainDisplay.Handle, WM_SETREDRAW, IntPtr.Zero, IntPtr.Zero)
         ' While a result is showing, a new start goes to the Next slot even though startTick1 is
         ' 0.
-        If startTick1 = 0 AndAlso Not isShowingResult Then
+        Dim isMainStart As Boolean = startTick1 = 0 AndAlso Not isShowingResult
+        If isMainStart Then
             ' 1. 計測開始 (メイン表示の準備)
             isDQ = False
             isFoulStart = False
@@ -319,7 +320,7 @@ Partial Public Class Form1
         If frm2 IsNot Nothing AndAlso Not frm2.IsDisposed Then
             frm2.UnlockDisplay()
             frm2.SetShowOnStopOnly(currentConfig.ShowOnStopOnly)
-            If startTick1 = 0 AndAlso Not isShowingResult Then frm2.UpdateTime("0.000")
+            If isMainStart Then frm2.UpdateTime("0.000")
             If currentConfig.ShowOnStopOnly Then frm2.SetMeasuringMode(True)
         End If
 

@@ -10,7 +10,9 @@ Partial Public Class Form1
 #Region "语音播报功能 (Speech Logic)"
 
     Private Async Sub synth_SpeakCompleted(ByVal sender As Object, ByVal e As SpeakCompletedEventArgs) Handles synth.SpeakCompleted
-        ' Restores the other applications once the synthesizer finishes the prompt.
+        ' Restores the other applications once the synthesizer finishes the prompt; a prompt
+        ' cancelled for a newer one leaves them lowered.
+        If e.Cancelled Then Return
         Await FadeOthersVolumeAsync(1.0F, 1000)
     End Sub
 
@@ -87,14 +89,14 @@ Partial Public Class Form1
             Dim useEnglish As Boolean = Not CultureInfo.CurrentUICulture.Name.StartsWith("ja")
             Dim targetCulture = If(useEnglish, "en", "ja")
             Dim voice = synth.GetInstalledVoices().FirstOrDefault(Function(v) v.VoiceInfo.Culture.Name.StartsWith(targetCulture))
-            ' If no voice matches, the current voice stays selected.
+            ' If no voice matches, the current voice stays selected at the default rate.
+            synth.Rate = -1
             If voice IsNot Nothing Then
                 synth.SelectVoice(voice.VoiceInfo.Name)
                 synth.Rate = If(useEnglish, 1, 2)
             End If
 
             synth.Volume = 100
-            synth.Rate = -1
             synth.SpeakAsyncCancelAll()
             synth.SpeakAsync(msg)
         Catch ex As Exception

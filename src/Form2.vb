@@ -258,7 +258,7 @@ Public Class Form2
                 g.TranslateTransform(picCanvas.Width / 2, picCanvas.Height / 2)
                 g.ScaleTransform(scale, scale * 1.1F)
                 Dim sf As New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
-                g.DrawString(txt, _effectFont, br, New PointF(0, 0), sf)
+                If _flashVisible Then g.DrawString(txt, _effectFont, br, New PointF(0, 0), sf)
                 g.Restore(gsState)
             End Using
 

@@ -64,6 +64,8 @@ Public Class Form3
 
     Private _isReadyVisible As Boolean = False
     Private _isFoulVisible As Boolean = False
+    ''' <summary>Counts the false-start texts shown, so each auto-hide ends only its own.</summary>
+    Private _foulShownCount As Integer = 0
 
     Private pnlReds As Panel() = New Panel() {New Panel(), New Panel(), New Panel()}
     Private pnlBlue As New Panel()
@@ -270,6 +272,7 @@ Public Class Form3
                 Dim textRect As New RectangleF(0, 0, Me.ClientSize.Width, Me.ClientSize.Height)
                 Dim sf As New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
                 g.DrawString(showText, selectedFont, textBrush, textRect, sf)
+                sf.Dispose()
             End Using
         Catch
             Using fallbackFont As New Font("Sans Serif", 20, FontStyle.Bold, GraphicsUnit.Pixel)
@@ -282,15 +285,16 @@ Public Class Form3
         End Try
     End Sub
     Public Sub SetCourseImage(path As String, invert As Boolean)
+        picBackground.Image?.Dispose()
         Try
             If System.IO.File.Exists(path) Then
                 Dim bmp As Bitmap
 
                 ' ファイルを排他せず読み込み
-                Using fs As New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)
+                Using fs As New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read), img = Drawing.Image.FromStream(fs)
                     ' Copying into a new Bitmap lets the file stream close without the displayed
                     ' image depending on it.
-                    bmp = New Bitmap(Drawing.Image.FromStream(fs))
+                    bmp = New Bitmap(img)
                 End Using
 
                 If invert Then
@@ -334,6 +338,8 @@ Public Class Form3
         _isReadyVisible = False
 
         If show Then
+            _foulShownCount += 1
+            Dim shown As Integer = _foulShownCount
             picBackground.Visible = False
             picMessage.Visible = True
             picMessage.BringToFront()
@@ -345,10 +351,10 @@ Public Class Form3
 
             picMessage.Invalidate()
 
-            ' The 10-second auto-hide only acts if the false-start text is still showing, so an
-            ' earlier hide, READY or reset makes it do nothing.
+            ' The 10-second auto-hide only acts if this false-start text is still showing, so an
+            ' earlier hide, READY, reset or a later false start makes it do nothing.
             Await Task.Delay(10000)
-            If _isFoulVisible Then
+            If _isFoulVisible AndAlso shown = _foulShownCount Then
                 _isFoulVisible = False
                 picBackground.Visible = True
                 picMessage.Visible = False

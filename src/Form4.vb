@@ -184,8 +184,11 @@ Public Class Form4
             ' background. On failure the raw resource is used instead.
             Dim rawImg As Image = If(chk.Checked, My.Resources.Resource1._on, My.Resources.Resource1.off)
             Dim bmp As New Bitmap(rawImg)
+            rawImg.Dispose()
             bmp.MakeTransparent(Color.Black)
+            Dim oldImage As Image = chk.Image
             chk.Image = bmp
+            oldImage?.Dispose()
         Catch
             chk.Image = If(chk.Checked, My.Resources.Resource1._on, My.Resources.Resource1.off)
         End Try
@@ -322,7 +325,7 @@ Public Class Form4
                             If chkInvertImage.Checked Then
                                 ' The untouched originalImage is kept so that toggling back
                                 ' restores the exact pixels.
-                                picPreview.Image = InvertBitmap(CType(originalImage.Clone(), Bitmap))
+                                picPreview.Image = InvertBitmap(CType(originalImage, Bitmap))
                             Else
                                 picPreview.Image = CType(originalImage.Clone(), Image)
                             End If
@@ -337,6 +340,9 @@ Public Class Form4
                     End If
                 Catch ex As Exception
                     ' エラー処理
+                    ' A saved picture that can't be read is dropped, and the invert switch restored.
+                    _lastSelectedPath = ""
+                    chkInvertImage.Checked = config.InvertCourseImage
                 End Try
 
                 Me.Text = "各種設定"
@@ -741,7 +747,7 @@ Public Class Form4
         If picPreview.Image IsNot Nothing AndAlso originalImage IsNot Nothing Then
             If picPreview.Image IsNot Nothing Then picPreview.Image.Dispose()
             If chkInvertImage.Checked Then
-                picPreview.Image = InvertBitmap(CType(originalImage.Clone(), Bitmap))
+                picPreview.Image = InvertBitmap(CType(originalImage, Bitmap))
             Else
                 picPreview.Image = CType(originalImage.Clone(), Image)
             End If
