@@ -21,16 +21,16 @@ Partial Public Class Form1
         ' 3. コントロールの有効チェック
         If b.IsDisposed OrElse Not b.IsHandleCreated Then Return
 
-        Dim flg As Boolean
+        Dim isPointerOver As Boolean
 
         ' 4. フォーカスを外してボタンの表示を整える
         Me.ActiveControl = Nothing
         If b.Enabled Then
             ' クリック後にマウスがコントロール内にあるか判定
-            flg = b.ClientRectangle.Contains(b.PointToClient(Cursor.Position))
+            isPointerOver = b.ClientRectangle.Contains(b.PointToClient(Cursor.Position))
             ' Blue shows the pointer is still over the button; otherwise the idle colours come
             ' back.
-            If flg Then
+            If isPointerOver Then
                 ' マウスがあればフォーカス枠を「フォーカスあり」の状態にしておく
                 b.ForeColor = Color.Blue                    '文字色
                 b.FlatAppearance.BorderColor = Color.Blue   '外枠の色
@@ -125,9 +125,9 @@ Partial Public Class Form1
 
         ' 各項目からデータを抽出
         ' 例: "ゼッケン: 288" -> "288"
-        Dim currentZekken As String = parts(0).Substring(parts(0).IndexOf(":") + 1).Trim()
-        Dim currentP1 As String = parts(3).Substring(parts(3).IndexOf(":") + 1).Trim()
-        Dim currentP2 As String = parts(4).Substring(parts(4).IndexOf(":") + 1).Trim()
+        Dim oldZekken As String = parts(0).Substring(parts(0).IndexOf(":") + 1).Trim()
+        Dim oldP1 As String = parts(3).Substring(parts(3).IndexOf(":") + 1).Trim()
+        Dim oldP2 As String = parts(4).Substring(parts(4).IndexOf(":") + 1).Trim()
 
 
         ' --- 1. 入力用ダイアログの起動 ---
@@ -135,12 +135,12 @@ Partial Public Class Form1
         Dim strNewP1 As String = If(isEn, "Edit Touch (P1) count:", "タッチ(P1)回数を修正:")
         Dim strNewP2 As String = If(isEn, "Edit Fall (P2) count:", "転倒(P2)回数を修正:")
         Dim strTitle As String = If(isEn, "Edit", "修正")
-        Dim newZekken As String = InputBox(strNewZekken, strTitle, currentZekken)
+        Dim newZekken As String = InputBox(strNewZekken, strTitle, oldZekken)
         If String.IsNullOrWhiteSpace(newZekken) Then Return ' キャンセルまたは空
 
         Dim newP1 As Integer, newP2 As Integer
-        If Not Integer.TryParse(InputBox(strNewP1, strTitle, currentP1), newP1) Then Return
-        If Not Integer.TryParse(InputBox(strNewP2, strTitle, currentP2), newP2) Then Return
+        If Not Integer.TryParse(InputBox(strNewP1, strTitle, oldP1), newP1) Then Return
+        If Not Integer.TryParse(InputBox(strNewP2, strTitle, oldP2), newP2) Then Return
 
         ' --- 2. グローバル変数の更新 ---
         ' 現在のカウントを更新（次の走行のカウントを減らす場合を考慮し、入力された値で上書き）
@@ -170,7 +170,7 @@ Partial Public Class Form1
             ' --- 4. 「現在保持している前回のペナルティ時間」を抜いて「新しいペナルティ時間」を加算 ---
 
             ' 前回のペナルティ秒数を一旦抜く
-            Dim oldPenaltySeconds As Double = (Integer.Parse(currentP1) * CDbl(numPenalty1Sec.Value)) + (Integer.Parse(currentP2) * CDbl(numPenalty2Sec.Value))
+            Dim oldPenaltySeconds As Double = (Integer.Parse(oldP1) * CDbl(numPenalty1Sec.Value)) + (Integer.Parse(oldP2) * CDbl(numPenalty2Sec.Value))
 
             ' 新しいペナルティ秒数を加算
             Dim newPenaltySeconds As Double = (newP1 * CDbl(numPenalty1Sec.Value)) + (newP2 * CDbl(numPenalty2Sec.Value))
@@ -237,23 +237,23 @@ Partial Public Class Form1
     ''' becomes "TwoEightEight" and "12A" becomes "OneTwo".
     ''' </summary>
     Private Function ConvertDigitToReading(digits As String) As String
-        Dim sb As New List(Of String)
+        Dim readings As New List(Of String)
         Dim num As String = digits.Trim()
         For Each c As Char In num
             Dim reading As String = ToReading(c)
             If Not String.IsNullOrEmpty(reading) Then
-                sb.Add(reading)
+                readings.Add(reading)
             End If
         Next
-        Return String.Join("", sb)
+        Return String.Join("", readings)
     End Function
 
     Private Function ToReading(numChar As Char) As String
 
         ' The language is checked again on every character, following the current UI culture.
-        Dim isFix As Boolean = Globalization.CultureInfo.CurrentUICulture.Name.StartsWith("ja") '日本語かどうか
+        Dim isJapanese As Boolean = Globalization.CultureInfo.CurrentUICulture.Name.StartsWith("ja") '日本語かどうか
 
-        If isFix = False Then
+        If isJapanese = False Then
             Select Case numChar
                 Case "0"c : Return "Zero"
                 Case "1"c : Return "One"
@@ -356,9 +356,9 @@ Partial Public Class Form1
             Try
                 ' Each history row is written verbatim, so every CSV column still carries its
                 ' label text. Encoding.UTF8 writes a byte-order mark.
-                Using sw As New IO.StreamWriter(sfd.FileName, False, System.Text.Encoding.UTF8)
+                Using writer As New IO.StreamWriter(sfd.FileName, False, System.Text.Encoding.UTF8)
                     For Each item In lstHistory.Items
-                        sw.WriteLine(item.ToString())
+                        writer.WriteLine(item.ToString())
                     Next
                 End Using
 

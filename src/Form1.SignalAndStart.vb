@@ -180,11 +180,11 @@ Partial Public Class Form1
 
 
             ' フライング確定時の読み上げ（未設定なら既定の文言を使用）
-            Dim mainFlyingPhrase As String = If(isEnglish, "False Start", "フライング")
-            Dim dqPhrase As String = If(String.IsNullOrWhiteSpace(currentConfig.FlyingPhrase), mainFlyingPhrase, currentConfig.FlyingPhrase)
+            Dim defaultPhrase As String = If(isEnglish, "False Start", "フライング")
+            Dim flyingPhrase As String = If(String.IsNullOrWhiteSpace(currentConfig.FlyingPhrase), defaultPhrase, currentConfig.FlyingPhrase)
 
             ' Speech runs off the UI thread and is not awaited, so the handler returns right away.
-            Task.Run(Sub() ExecuteSpeak(dqPhrase))
+            Task.Run(Sub() ExecuteSpeak(flyingPhrase))
 
             UpdatePenaltyDisplay()
             UpdateButtonStates()
@@ -192,16 +192,16 @@ Partial Public Class Form1
         End If
 
         ' 4. 計測モードによる分岐
-        Dim phase As Integer = currentConfig.MeasureModeIndex
+        Dim modeIndex As Integer = currentConfig.MeasureModeIndex
         If swChata.IsRunning AndAlso swChata.Elapsed.TotalSeconds < currentConfig.ChataTimeSec Then
             ' チャタ防止時間内は何もしない
             Return
         End If
 
         ' マスター操作
-        Select Case phase
+        Select Case modeIndex
             Case 0, 1
-                ' フェーズ0, 1: 測定開始（測定中・結果表示中は次の計測を開始）
+                ' モード0, 1: 測定開始（測定中・結果表示中は次の計測を開始）
                 swChata.Restart()
 
                 ' In modes 0 and 1 a press while a run is timing or a result is showing starts an

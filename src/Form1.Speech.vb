@@ -43,14 +43,14 @@ Partial Public Class Form1
                 Await Task.Delay(500)
 
                 ' 计算最长等待时间（秒），至少 3 秒
-                Dim safetyMargin As Double = Math.Max(3, msg.Length / 5 + 0)
+                Dim maxWaitSeconds As Double = Math.Max(3, msg.Length / 5 + 0)
                 ' Example: a 40-character message waits up to 8 seconds, a short one 3.
                 Dim startWait = DateTime.Now
 
                 Do
                     ' 超过最长等待时间则不再等待
                     Dim elapsed = DateTime.Now - startWait
-                    If elapsed.TotalSeconds >= safetyMargin Then
+                    If elapsed.TotalSeconds >= maxWaitSeconds Then
                         Exit Do
                     End If
 
@@ -83,7 +83,7 @@ Partial Public Class Form1
             Return
         End If
 
-        Dim switchSpeaker As Boolean = False
+        Dim speechFailed As Boolean = False
         Try
             ' Any UI culture other than Japanese uses an English voice.
             Dim useEnglish As Boolean = Not CultureInfo.CurrentUICulture.Name.StartsWith("ja")
@@ -102,10 +102,10 @@ Partial Public Class Form1
         Catch ex As Exception
             ' If the synthesizer throws, SpeakCompleted will not restore the volume, so it is
             ' restored here.
-            switchSpeaker = True
+            speechFailed = True
         End Try
 
-        If switchSpeaker Then
+        If speechFailed Then
             Await FadeOthersVolumeAsync(1.0F, 500)
         End If
     End Sub

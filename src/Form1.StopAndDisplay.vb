@@ -489,10 +489,10 @@ Partial Public Class Form1
         pnlNextInfo.Visible = Not isFreeMode
 
         ' 動いているプロセスがあるか
-        Dim hasActProcess As Boolean = (startTick1 > 0 OrElse isFoulStart OrElse isDQ)
+        Dim isRacing As Boolean = (startTick1 > 0 OrElse isFoulStart OrElse isDQ)
         Dim isOnCourse As Boolean = (startTick2 > 0 OrElse isFoulStart_Next OrElse isDQ_Next)
         ' Changing mode discards any run in progress or waiting car.
-        If hasActProcess OrElse isOnCourse Then
+        If isRacing OrElse isOnCourse Then
             ResetRaceState()
         End If
 

@@ -96,21 +96,21 @@ Partial Public Class Form1
             frm2 = New Form2
             frm2.TopMost = True
 
-            Dim myPhFont As Font
-            Dim myPhColor As Color
+            Dim phraseFont As Font
+            Dim phraseColor As Color
 
             ' An open Form4 takes precedence, so the audience display matches the live phrase
             ' style instead of the saved config.
             If frm4 IsNot Nothing AndAlso Not frm4.IsDisposed Then
-                myPhFont = frm4.txtBestPhrase.Font
-                myPhColor = frm4.txtBestPhrase.ForeColor
+                phraseFont = frm4.txtBestPhrase.Font
+                phraseColor = frm4.txtBestPhrase.ForeColor
             Else
-                myPhFont = New Font(Me.currentConfig.EffectFontName, currentConfig.EffectFontSize, currentConfig.EffectFontStyle)
-                myPhColor = Color.FromArgb(currentConfig.EffectFontColor)
+                phraseFont = New Font(Me.currentConfig.EffectFontName, currentConfig.EffectFontSize, currentConfig.EffectFontStyle)
+                phraseColor = Color.FromArgb(currentConfig.EffectFontColor)
             End If
 
             ' Fonts are applied before Show so the first paint already uses them.
-            frm2.SetDisplayFonts(Me.lblMainDisplay.Font, myPhFont, myPhColor)
+            frm2.SetDisplayFonts(Me.lblMainDisplay.Font, phraseFont, phraseColor)
             frm2.Show()
         Else
             frm2.Activate()

@@ -502,7 +502,7 @@ Public Class Form2
         End If
     End Sub
 
-    Private Sub 画面を閉じるToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ウィンドウを閉じるToolStripMenuItem.Click
+    Private Sub ウィンドウを閉じるToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ウィンドウを閉じるToolStripMenuItem.Click
         Me.Close()
     End Sub
     ''' <summary>

@@ -25,33 +25,33 @@ Public Class Form3
             ' LParam carries the cursor's screen position, x in the low 16 bits and y in the high
             ' bits, each signed, so it is converted to client coordinates before testing against
             ' the edges.
-            Dim screenPoint As Point = Me.PointToClient(New Point(CInt(m.LParam.ToInt64() << 32 >> 32)))
+            Dim clientPoint As Point = Me.PointToClient(New Point(CInt(m.LParam.ToInt64() << 32 >> 32)))
             Dim hitThreshold As Integer = 15
             ' Corners are tested before plain edges, so a 15-pixel square at each corner gives
             ' diagonal resizing on this borderless window.
-            If screenPoint.X <= hitThreshold Then
-                If screenPoint.Y <= hitThreshold Then
+            If clientPoint.X <= hitThreshold Then
+                If clientPoint.Y <= hitThreshold Then
                     m.Result = New IntPtr(HitTest.HTTOPLEFT)
-                ElseIf screenPoint.Y >= Me.ClientSize.Height - hitThreshold Then
+                ElseIf clientPoint.Y >= Me.ClientSize.Height - hitThreshold Then
                     m.Result = New IntPtr(HitTest.HTBOTTOMLEFT)
                 Else
                     m.Result = New IntPtr(HitTest.HTLEFT)
                 End If
                 Return
-            ElseIf screenPoint.X >= Me.ClientSize.Width - hitThreshold Then
-                If screenPoint.Y <= hitThreshold Then
+            ElseIf clientPoint.X >= Me.ClientSize.Width - hitThreshold Then
+                If clientPoint.Y <= hitThreshold Then
                     m.Result = New IntPtr(HitTest.HTTOPRIGHT)
-                ElseIf screenPoint.Y >= Me.ClientSize.Height - hitThreshold Then
+                ElseIf clientPoint.Y >= Me.ClientSize.Height - hitThreshold Then
                     m.Result = New IntPtr(HitTest.HTBOTTOMRIGHT)
                 Else
                     m.Result = New IntPtr(HitTest.HTRIGHT)
                 End If
                 Return
             Else
-                If screenPoint.Y <= hitThreshold Then
+                If clientPoint.Y <= hitThreshold Then
                     m.Result = New IntPtr(HitTest.HTTOP)
                     Return
-                ElseIf screenPoint.Y >= Me.ClientSize.Height - hitThreshold Then
+                ElseIf clientPoint.Y >= Me.ClientSize.Height - hitThreshold Then
                     m.Result = New IntPtr(HitTest.HTBOTTOM)
                     Return
                 End If
@@ -154,9 +154,9 @@ Public Class Form3
         Next
         '円を生成
         '縦横短い方を採用
-        Dim size2 = If(w < h, CInt(w * 0.95), CInt(h * 0.95))
-        pnlBlue.Size = New Size(size2, size2)
-        pnlBlue.Location = New Point(CInt((w - size2) / 2), CInt((h - size2) / 2))
+        Dim circleSize = If(w < h, CInt(w * 0.95), CInt(h * 0.95))
+        pnlBlue.Size = New Size(circleSize, circleSize)
+        pnlBlue.Location = New Point(CInt((w - circleSize) / 2), CInt((h - circleSize) / 2))
         SetRoundRegion(pnlBlue)
         For Each p In pnlReds
             p.SendToBack()

@@ -202,7 +202,7 @@ Public Class Form4
     '''<summary>
     '''ベストタイム表示
     '''</summary>
-    Private Sub chkBestPhrase_CheckedChanged_1(sender As Object, e As EventArgs) Handles chkBestPhrase.CheckedChanged
+    Private Sub chkBestPhrase_CheckedChanged(sender As Object, e As EventArgs) Handles chkBestPhrase.CheckedChanged
         UpdateCheckBoxImage(chkBestPhrase)
     End Sub
     Private Sub Form4_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -803,10 +803,10 @@ Public Class Form4
             Dim mainPic As PictureBox = Nothing
             ' Form3's picBackground is WithEvents, so it is a property, looked up by name including
             ' non-public ones. If it is renamed, GetProperty returns Nothing and the sync does nothing.
-            Dim fieldInfo As System.Reflection.PropertyInfo = GetType(Form3).GetProperty("picBackground", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic)
+            Dim pictureProperty As System.Reflection.PropertyInfo = GetType(Form3).GetProperty("picBackground", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic)
 
-            If fieldInfo IsNot Nothing Then
-                mainPic = CType(fieldInfo.GetValue(f3), PictureBox)
+            If pictureProperty IsNot Nothing Then
+                mainPic = CType(pictureProperty.GetValue(f3), PictureBox)
             End If
 
             If mainPic IsNot Nothing Then
