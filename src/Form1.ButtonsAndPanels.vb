@@ -18,17 +18,16 @@ Partial Public Class Form1
         ' 言語判定（英語表記が必要かどうか）
         Dim isEnglish As Boolean = Not System.Globalization.CultureInfo.CurrentUICulture.Name.StartsWith("ja")
 
-        Dim config = currentConfig ' AppConfig
 
         ' --- 1. メイン操作ボタン ---
-        btnStart.Text = $"START( {GetFriendlyKeyName(config.StartKey)} )"
-        btnStop.Text = $"STOP( {GetFriendlyKeyName(config.StopKey)} )"
-        btnTentou.Text = $"SIGNAL( {GetFriendlyKeyName(config.TentouKey)} )"
+        btnStart.Text = $"START( {GetFriendlyKeyName(currentConfig.StartKey)} )"
+        btnStop.Text = $"STOP( {GetFriendlyKeyName(currentConfig.StopKey)} )"
+        btnTentou.Text = $"SIGNAL( {GetFriendlyKeyName(currentConfig.TentouKey)} )"
         Dim dqPrefix As String = If(isEnglish, "MISS COURSE", "MISS COURSE")
-        btnDisqualified.Text = $"{dqPrefix}{Environment.NewLine}( {GetFriendlyKeyName(config.DQKey)} )"
+        btnDisqualified.Text = $"{dqPrefix}{Environment.NewLine}( {GetFriendlyKeyName(currentConfig.DQKey)} )"
 
         ' --- 3. スプリットボタン ---
-        btnSplit.Text = $"SPLIT( {GetFriendlyKeyName(config.SplitKey)} )"
+        btnSplit.Text = $"SPLIT( {GetFriendlyKeyName(currentConfig.SplitKey)} )"
 
 
         ' --- 4. パイロンの追加・取消 ボタン (動的改行) ---
@@ -37,10 +36,10 @@ Partial Public Class Form1
         Dim p2AddLabel As String = If(isEnglish, "Fall", "転倒")
         Dim p2CancelLabel As String = If(isEnglish, "Cancel Fall", "転倒取消")
 
-        btnP1_Add.Text = $"{p1AddLabel}{Environment.NewLine}( {GetFriendlyKeyName(config.P1AddKey)} )"
-        btnP1_Cancel.Text = $"{p1CancelLabel}{Environment.NewLine}( {GetFriendlyKeyName(config.P1CancelKey)} )"
-        btnP2_Add.Text = $"{p2AddLabel}{Environment.NewLine}( {GetFriendlyKeyName(config.P2AddKey)} )"
-        btnP2_Cancel.Text = $"{p2CancelLabel}{Environment.NewLine}( {GetFriendlyKeyName(config.P2CancelKey)} )"
+        btnP1_Add.Text = $"{p1AddLabel}{Environment.NewLine}( {GetFriendlyKeyName(currentConfig.P1AddKey)} )"
+        btnP1_Cancel.Text = $"{p1CancelLabel}{Environment.NewLine}( {GetFriendlyKeyName(currentConfig.P1CancelKey)} )"
+        btnP2_Add.Text = $"{p2AddLabel}{Environment.NewLine}( {GetFriendlyKeyName(currentConfig.P2AddKey)} )"
+        btnP2_Cancel.Text = $"{p2CancelLabel}{Environment.NewLine}( {GetFriendlyKeyName(currentConfig.P2CancelKey)} )"
 
     End Sub
 #End Region
@@ -49,9 +48,6 @@ Partial Public Class Form1
         ' --- 0. 言語判定（表記を出し分けるためのフラグ） ---
         Dim isEnglish As Boolean = Not System.Globalization.CultureInfo.CurrentUICulture.Name.StartsWith("ja")
 
-        ' --- 多重表示判定（二重起動ガード） ---
-        Dim frm3IsOpen As Boolean
-        If frm3 IsNot Nothing AndAlso Not frm3.IsDisposed Then frm3IsOpen = True Else frm3IsOpen = False
 
         ' タイムアタックモード：1回目のゴールでロック解除
         ' スプリットモード：2回目のゴールでロック解除
@@ -112,8 +108,7 @@ Partial Public Class Form1
             btnTentou.BackColor = Color.Red
             btnTentou.ForeColor = Color.White
         ElseIf canTentou Then
-            Dim config = currentConfig ' AppConfig
-            btnTentou.Text = $"SIGNAL( {GetFriendlyKeyName(config.TentouKey)} )"
+            btnTentou.Text = $"SIGNAL( {GetFriendlyKeyName(currentConfig.TentouKey)} )"
             btnTentou.BackColor = Color.Black
             btnTentou.ForeColor = Color.White
             btnTentou.FlatAppearance.BorderColor = Color.FromArgb(64, 64, 64)

@@ -53,7 +53,7 @@ Partial Public Class Form1
         ' is the running flag, so 0 must always mean idle.
         If startTick1 > 0 OrElse startTick2 > 0 Then
             'チャタリング防止タイムのチェック
-            If swChataStop.IsRunning AndAlso swChataStop.Elapsed.TotalSeconds < Convert.ToDouble(currentConfig.ChataTimeSec) Then
+            If swChataStop.IsRunning AndAlso swChataStop.Elapsed.TotalSeconds < currentConfig.ChataTimeSec Then
                 Exit Sub
             Else
                 'チャタリング防止タイマーをリセットして開始

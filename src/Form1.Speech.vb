@@ -43,7 +43,7 @@ Partial Public Class Form1
                 Await Task.Delay(500)
 
                 ' 计算最长等待时间（秒），至少 3 秒
-                Dim maxWaitSeconds As Double = Math.Max(3, msg.Length / 5 + 0)
+                Dim maxWaitSeconds As Double = Math.Max(3, msg.Length / 5)
                 ' Example: a 40-character message waits up to 8 seconds, a short one 3.
                 Dim startWait = DateTime.Now
 

@@ -603,8 +603,7 @@ Partial Public Class Form1
         ' 音声の組み立て（ベスト時はベスト用を優先）
         Dim phrase As String = ""
         If isNewRecord AndAlso currentConfig.IsBestPhraseEnabled Then
-            Dim txt = If(Not (String.IsNullOrWhiteSpace(currentConfig.DisplayPhrase)), String.Concat(currentConfig.DisplayPhrase, "、"), If(Not (IsEN), "ベストレコード、", "New Best Record, "))
-            phrase = txt
+            phrase = If(Not (String.IsNullOrWhiteSpace(currentConfig.DisplayPhrase)), String.Concat(currentConfig.DisplayPhrase, "、"), If(Not (IsEN), "ベストレコード、", "New Best Record, "))
         Else
             ' 通常時はタイム読み上げ
             phrase = currentConfig.SpeakPhrase

@@ -250,9 +250,7 @@ Public Class Form2
         If _isMeasuringMode AndAlso _showOnStopOnly Then
             Using br As New SolidBrush(Color.Yellow)
                 Dim gsState = g.Save()
-                Dim txt As String
-                Dim gmD As String = If(isEn, "Measuring", "計測中")
-                txt = gmD
+                Dim txt As String = If(isEn, "Measuring", "計測中")
                 Dim sz = g.MeasureString(txt, _effectFont)
                 Dim scale = picCanvas.Width * 0.7F / sz.Width
                 g.TranslateTransform(picCanvas.Width / 2, picCanvas.Height / 2)

@@ -268,7 +268,6 @@ Public Class Form3
                 currentFontSize -= 2
             End While
             Using selectedFont As New Font(fontName, currentFontSize, impactFontStyle, GraphicsUnit.Pixel)
-                Dim textSize As SizeF = g.MeasureString(showText, selectedFont)
                 Dim textRect As New RectangleF(0, 0, Me.ClientSize.Width, Me.ClientSize.Height)
                 Dim sf As New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
                 g.DrawString(showText, selectedFont, textBrush, textRect, sf)

@@ -357,8 +357,7 @@ Public Class Form4
                 Try
                     chkUseCustomChime.Checked = config.UseCustomChime
                     ' A null path is shown as an empty box.
-                    Dim pathStr As String = If(config.CustomChimePath, "")
-                    txtCustomChime.Text = pathStr
+                    txtCustomChime.Text = If(config.CustomChimePath, "")
 
                     txtCustomChime.Enabled = config.UseCustomChime
 
@@ -876,7 +875,6 @@ Public Class Form4
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         SaveAndClose()
-        Return
     End Sub
 
     'Myウェブサイト
