@@ -49,7 +49,7 @@ Partial Public Class Form1
         ' 2. もしファイルがなかった場合の初期化（初回起動時）
         '    (AppConfig.Load内でファイルがない場合はデフォルトが返りますが、
         '     初回だけ確実にデフォルト値をセットしたい場合はここに書きます)
-        If Not System.IO.File.Exists(System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "appconfig.xml")) Then
+        If Not System.IO.File.Exists(System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, FileName)) Then
             ' On first run, with no file in the application folder, mode 0 and live display are
             ' forced and then written out.
             currentConfig.MeasureModeIndex = 0

@@ -13,9 +13,9 @@ Partial Public Class Form1
             ' The panel holds mouse capture after the press; it must be released first or the
             ' system drag does not start.
             ReleaseCapture()
-            ' wParam 2 is HTCAPTION, so Windows treats this press as a click on a caption bar and
+            ' With HT_CAPTION as wParam, Windows treats this press as a click on a caption bar and
             ' runs its own window drag.
-            SendMessage(MyBase.Handle, WM_NCLBUTTONDOWN, 2, 0)
+            SendMessage(MyBase.Handle, WM_NCLBUTTONDOWN, HT_CAPTION, 0)
         End If
     End Sub
 
