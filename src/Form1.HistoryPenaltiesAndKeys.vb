@@ -809,7 +809,7 @@ Partial Public Class Form1
             ' 2. Form2のラベルに適用
             frm2.SetDisplayFonts(appliedFont, effectFont, effectColor)
 
-            ' 3. 追加：起動時にタイトル文字（EffectTitle）も反映
+            ' 3. 起動時にタイトル文字（EffectTitle）も反映
             frm2.UpdateEffectText(currentConfig.DisplayPhrase)
 
             ' 再描画を促す
@@ -818,7 +818,7 @@ Partial Public Class Form1
 
         '''''''''''''''''''''''''''''''''''''''''''''
         ' コース画像設定の反映
-        ' 第3表示のコース画像適用処理を追加
+        ' 第3表示のコース画像適用処理
         If frm3 IsNot Nothing AndAlso Not frm3.IsDisposed Then
             ' ここでコンフィグに保存されている画像を反映
             frm3.SetCourseImage(currentConfig.CourseImagePath, currentConfig.InvertCourseImage)

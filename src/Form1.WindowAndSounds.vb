@@ -1,5 +1,4 @@
 Imports System.Threading
-Imports RandomGen2
 Imports System.Speech.Synthesis
 Imports NAudio.Wasapi.CoreAudioApi
 Imports System.Runtime.InteropServices

@@ -1,4 +1,3 @@
-' ★ Form2.vb
 ' キャンバスペインティング中心。表示更新は picCanvas.Invalidate(), _timeText セットで反映。
 ' 使用可能なフィールド群：_timeText, _effectText, _effectColor, _timeFont, _effectFont など。
 
@@ -65,7 +64,6 @@ Public Class Form2
         picCanvas.Invalidate() ' ★再描画
     End Sub
 
-    ' Form2.vb
     Private Sub Form2_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         ' _timeFont must already be set, because its Size is read here.
@@ -88,7 +86,7 @@ Public Class Form2
         Me.UpdateStyles()
 
         '--------------------------------------------------------------------
-        ' ★修正点：Form1インスタンスへの明示的なキャストと、currentConfig必須
+        ' Form1インスタンスへの明示的なキャストと、currentConfig必須
         '--------------------------------------------------------------------
         ' OwnerをForm1型にキャスト
         Dim f1 As Form1 = DirectCast(Me.Owner, Form1)
@@ -510,7 +508,7 @@ Public Class Form2
     Private Const WM_NCHITTEST As Integer = 132
     Private Const WM_NCLBUTTONDOWN As Integer = 161
     Private Const HT_CAPTION As Integer = 2
-    ' ★一覧（ドロップダウン）なしのシンプルなコンテキストメニューに変更
+    ' 一覧（ドロップダウン）なしのシンプルなコンテキストメニュー
     Private Sub picCanvas_MouseDown(sender As Object, e As MouseEventArgs) Handles picCanvas.MouseDown
 
         If e.Button = MouseButtons.Left Then

@@ -331,7 +331,7 @@ Public Class Form4
                             End If
                             picPreview.SizeMode = PictureBoxSizeMode.Zoom
 
-                            ' 【追加】起動時に（表示されている）ForeverメインフォームのコースPBに反映
+                            ' 起動時に（表示されている）Form3メインフォームのコースPBに反映
                             SyncToForm3()
                         End If
                     Else
@@ -442,7 +442,7 @@ Public Class Form4
     End Sub
     ' --- KeyDownイベント ---
     Private Sub KeyConfig_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles txtStart.KeyDown, txtStop.KeyDown, txtTentou.KeyDown, txtDQ.KeyDown, txtP1Add.KeyDown, txtP1Cancel.KeyDown, txtP2Add.KeyDown, txtP2Cancel.KeyDown, txtSplit.KeyDown
-        ' ★重複チェック追加
+        ' 重複チェック
         Dim isEn As Boolean = Not CultureInfo.CurrentUICulture.Name.StartsWith("ja")
         Dim tb As TextBox = CType(sender, TextBox)
         ' KeyCode excludes modifier flags, so Shift+A is stored as A.
@@ -520,7 +520,7 @@ Public Class Form4
         config.DisplayTimeSec = numDisplayTime.Value
         config.ChataTimeSec = numChata.Value
 
-        ' Var2: コース図読込
+        ' コース図読込
         ' 選択された画像パスの保存
         config.CourseImagePath = _lastSelectedPath
 
@@ -624,7 +624,7 @@ Public Class Form4
     End Sub
     ''''キーコンフィグデフォルト設定''''
     Private Sub btnDefo_Click(sender As Object, e As EventArgs) Handles btnDefo.Click
-        ' 【修正】メッセージの多言語化
+        ' メッセージの多言語化
         Dim isEn As Boolean = Not CultureInfo.CurrentUICulture.Name.StartsWith("ja")
         Dim msg As String = If(isEn, "Reset key settings to default?", "キー設定を初期状態（デフォルト）に戻しますか？")
         Dim title As String = If(isEn, "Confirm", "確認")
@@ -642,7 +642,7 @@ Public Class Form4
             SetDefaultKey(txtP2Cancel, Keys.S)
             SetDefaultKey(txtSplit, Keys.X)
 
-            ' 【追加】通知
+            ' 通知
             MessageBox.Show(If(isEn, "Default values loaded. Click 'Save' to confirm.", "初期値をセットしました。「保存」を押すと確定します。"))
         End If
     End Sub
@@ -658,7 +658,7 @@ Public Class Form4
             Case Keys.Subtract, Keys.OemMinus : Return "-"
             Case Keys.Multiply : Return "*"
             Case Keys.Divide, Keys.OemQuestion : Return "/"
-            Case Keys.Decimal : Return "." ' <--- 追加
+            Case Keys.Decimal : Return "."
             ' Strips the leading D, for example "D5" becomes "5".
             Case Keys.D0 To Keys.D9 : Return k.ToString.Substring(1)
             ' For example, "NumPad5" becomes "n5".
@@ -677,16 +677,16 @@ Public Class Form4
         ' dialog.
         If _isLoading Then Exit Sub
 
-        ' 【修正】言語判定
+        ' 言語判定
         Dim isEn As Boolean = Not CultureInfo.CurrentUICulture.Name.StartsWith("ja")
 
         If chkSelectImage.Checked Then
             Using ofd As New OpenFileDialog()
-                ' 【修正】フィルター名の多言語化
+                ' フィルター名の多言語化
                 Dim filterName As String = If(isEn, "Image Files", "画像ファイル")
                 ofd.Filter = $"{filterName} (*.png;*.jpg;*.jpeg;*.bmp)|*.png;*.jpg;*.jpeg;*.bmp"
 
-                ' 【修正】タイトルの多言語化
+                ' タイトルの多言語化
                 ofd.Title = If(isEn, "Select Course Map", "コース図を選択してください")
 
                 If ofd.ShowDialog() = DialogResult.OK Then
@@ -715,7 +715,7 @@ Public Class Form4
                     chkInvertImage.Checked = False
                     UpdateCheckBoxImage(chkInvertImage)
 
-                    ' プレビューの更新とForeverメイン画面との連動
+                    ' プレビューの更新とForm3メイン画面との連動
                     SyncToForm3()
                 Else
                     ' キャンセルされた場合はチェックを戻す
@@ -732,7 +732,7 @@ Public Class Form4
                 picPreview.Image.Dispose()
                 picPreview.Image = Nothing
             End If
-            ' --- 反転リセット処理を追加 ---
+            ' --- 反転リセット処理 ---
             chkInvertImage.Checked = False
             UpdateCheckBoxImage(chkInvertImage)
             ' ------------------------------
@@ -750,7 +750,7 @@ Public Class Form4
             Else
                 picPreview.Image = CType(originalImage.Clone(), Image)
             End If
-            ' --- プレビューの更新に続けてForeverメイン画面との連動---
+            ' --- プレビューの更新に続けてForm3メイン画面との連動---
             SyncToForm3()
             ' ----------------------------------------------------
         End If
@@ -787,7 +787,7 @@ Public Class Form4
         Return invBmp
     End Function
 
-    ' C. Forever3画面と連動
+    ' C. Form3画面と連動
     ' Form4からForm3（メイン画面）の方のPictureBoxを直接更新する
     Private Sub SyncToForm3()
 
@@ -942,7 +942,7 @@ Public Class Form4
         ' enter/leave pair that clears the hover colours. The user's pointer moves with it.
         System.Windows.Forms.Cursor.Position = btn.PointToScreen(tempPoint)
 
-        ' 【追加】0.02秒待つ（ほぼ一瞬）
+        ' 0.02秒待つ（ほぼ一瞬）
         Await Task.Delay(20)
 
         ' さらに、すぐに次のシステム処理が走らないよう、一瞬だけカーソルをボタンの外へ飛ばす
