@@ -18,7 +18,6 @@ Partial Public Class Form1
         ' 言語判定（英語表記が必要かどうか）
         Dim isEnglish As Boolean = Not System.Globalization.CultureInfo.CurrentUICulture.Name.StartsWith("ja")
 
-
         ' --- 1. メイン操作ボタン ---
         btnStart.Text = $"START( {GetFriendlyKeyName(currentConfig.StartKey)} )"
         btnStop.Text = $"STOP( {GetFriendlyKeyName(currentConfig.StopKey)} )"
@@ -47,7 +46,6 @@ Partial Public Class Form1
     Public Sub UpdateButtonStates()
         ' --- 0. 言語判定（表記を出し分けるためのフラグ） ---
         Dim isEnglish As Boolean = Not System.Globalization.CultureInfo.CurrentUICulture.Name.StartsWith("ja")
-
 
         ' タイムアタックモード：1回目のゴールでロック解除
         ' スプリットモード：2回目のゴールでロック解除
